@@ -1,0 +1,56 @@
+Partial Class FormMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PanelLeft As System.Windows.Forms.Panel
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents TsslActivacion As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents TsslUsuario As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents TsslPuesto As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents FicherosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ListadosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAdministrador As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuUsuarios As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuConfiHorizontal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuConfiVertical As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCargarLogo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuBDVacia As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuModificarRuta As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMiUsuario As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCambioClave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuApp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAcercaDe As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFinalizar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuManual As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuClientes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuProveedores As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAlmacen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuVentas As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ComprasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuConsultaCompras As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuRegistrarCompra As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuComprasPendientes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FacturasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuNuevaFactura As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuConsultaFacturas As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFacturasPendientes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PresupuestosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuNuevoPresupuesto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuConsultaPresupuestos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AlbaranesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuNuevoAlbaran As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuConsultaAlbaranes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TsbBloquear As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolStripLabel2 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripLabel3 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ButtonCerrarCaja As System.Windows.Forms.Button
+    Friend WithEvents PictureBoxLogo As System.Windows.Forms.PictureBox
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AnticiposToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class
