@@ -75,7 +75,7 @@ Public Class ClaseSetup
         Return False
     End Function
 
-    Public WriteOnly Property VerticalSet(ByVal clave As String, Optional ByVal grupo As String = "APLICACION", Optional ByVal tipo As String = "TEXT", Optional vinculada As Boolean = False) As Object
+    Default Public WriteOnly Property VerticalSet(ByVal clave As String, Optional ByVal grupo As String = "APLICACION", Optional ByVal tipo As String = "TEXT", Optional vinculada As Boolean = False) As Object
         Set(ByVal value As Object)
             If Not vinculada Then
                 Dim Respuesta As Boolean = False

@@ -38,7 +38,7 @@ Public Class FormCierresCaja
 
         ' Round-tripping through ToShortDateString drops the time of day, so both pickers start at
         ' midnight: the range runs from 30 days before today to today.
-        DtpDesde.Value = DateAdd(DateInterval.Day, -30, Now.ToShortDateString)
+        DtpDesde.Value = DateAdd(DateInterval.Day, -30, CDate(Now.ToShortDateString))
         DtpHasta.Value = Now.ToShortDateString
 
         Me.Cursor = Cursors.WaitCursor

@@ -210,16 +210,16 @@ Public Class FormDAnticipo
                 With cLinea
                     ' Row 0 is taken as the single anticipo line. The document must have at least
                     ' one line row here, or this throws.
-                    .Id = cFactura.entidad.LineasDocumento(0)("Id")
-                    .PVP = cFactura.entidad.LineasDocumento(0)("PVP")
-                    .Impuesto = cFactura.entidad.LineasDocumento(0)("Impuesto")
+                    .Id = cFactura.entidad.LineasDocumento.Rows(0)("Id")
+                    .PVP = cFactura.entidad.LineasDocumento.Rows(0)("PVP")
+                    .Impuesto = cFactura.entidad.LineasDocumento.Rows(0)("Impuesto")
                 End With
                 ' Linea Old
                 cLineaOld = New ClassEntidadLinea
                 With cLineaOld
-                    .Id = cFactura.entidad.LineasDocumento(0)("Id")
-                    .PVP = cFactura.entidad.LineasDocumento(0)("PVP")
-                    .Impuesto = cFactura.entidad.LineasDocumento(0)("Impuesto")
+                    .Id = cFactura.entidad.LineasDocumento.Rows(0)("Id")
+                    .PVP = cFactura.entidad.LineasDocumento.Rows(0)("PVP")
+                    .Impuesto = cFactura.entidad.LineasDocumento.Rows(0)("Impuesto")
                 End With
 
                 ' Líneas
@@ -664,16 +664,16 @@ Public Class FormDAnticipo
             ' Dejamos el objeto cLinea inicial equivalente a cLineaOld
             cLinea = New ClassEntidadLinea
             With cLinea
-                .Id = cFactura.entidad.LineasDocumento(0)("Id")
-                .PVP = cFactura.entidad.LineasDocumento(0)("PVP")
-                .Impuesto = cFactura.entidad.LineasDocumento(0)("Impuesto")
+                .Id = cFactura.entidad.LineasDocumento.Rows(0)("Id")
+                .PVP = cFactura.entidad.LineasDocumento.Rows(0)("PVP")
+                .Impuesto = cFactura.entidad.LineasDocumento.Rows(0)("Impuesto")
             End With
             ' Linea Old
             cLineaOld = New ClassEntidadLinea
             With cLineaOld
-                .Id = cFactura.entidad.LineasDocumento(0)("Id")
-                .PVP = cFactura.entidad.LineasDocumento(0)("PVP")
-                .Impuesto = cFactura.entidad.LineasDocumento(0)("Impuesto")
+                .Id = cFactura.entidad.LineasDocumento.Rows(0)("Id")
+                .PVP = cFactura.entidad.LineasDocumento.Rows(0)("PVP")
+                .Impuesto = cFactura.entidad.LineasDocumento.Rows(0)("Impuesto")
             End With
         Else
             Mensajin("NO SE HA PODIDO RECUPERAR LA LÍNEA DE LA FACTURA")

@@ -94,16 +94,16 @@ Public Class FormDatosIniciales
         End If
         ' When soloRegistrar is set, the database is not replaced and only these company values
         ' are rewritten.
-        pConfiguracion.VerticalActual("EMPRESA", "DATOS EMPRESA", "TEXT") = TexEmpresa.Text
+        pConfiguracion.VerticalSet("EMPRESA", "DATOS EMPRESA", "TEXT") = TexEmpresa.Text
         ' Only the stored copy of the CIF is upper-cased. The registration post sends the stripped
         ' text as typed.
-        pConfiguracion.VerticalActual("CIF", "DATOS EMPRESA", "TEXT") = TexCIF.Text.ToUpper
-        pConfiguracion.VerticalActual("DIRECCION", "DATOS EMPRESA", "TEXT") = TexDireccion.Text
-        pConfiguracion.VerticalActual("LOCALIDAD", "DATOS EMPRESA", "TEXT") = TexLocalidad.Text
-        pConfiguracion.VerticalActual("PROVINCIA", "DATOS EMPRESA", "TEXT") = TexProvincia.Text
-        pConfiguracion.VerticalActual("CP", "DATOS EMPRESA", "TEXT") = TexCP.Text
-        pConfiguracion.VerticalActual("TELEFONO", "DATOS EMPRESA", "TEXT") = TexTelefono.Text
-        pConfiguracion.VerticalActual("CORREO ELECTRONICO", "DATOS EMPRESA", "TEXT") = TexCorreoE.Text
+        pConfiguracion.VerticalSet("CIF", "DATOS EMPRESA", "TEXT") = TexCIF.Text.ToUpper
+        pConfiguracion.VerticalSet("DIRECCION", "DATOS EMPRESA", "TEXT") = TexDireccion.Text
+        pConfiguracion.VerticalSet("LOCALIDAD", "DATOS EMPRESA", "TEXT") = TexLocalidad.Text
+        pConfiguracion.VerticalSet("PROVINCIA", "DATOS EMPRESA", "TEXT") = TexProvincia.Text
+        pConfiguracion.VerticalSet("CP", "DATOS EMPRESA", "TEXT") = TexCP.Text
+        pConfiguracion.VerticalSet("TELEFONO", "DATOS EMPRESA", "TEXT") = TexTelefono.Text
+        pConfiguracion.VerticalSet("CORREO ELECTRONICO", "DATOS EMPRESA", "TEXT") = TexCorreoE.Text
         If Not soloRegistrar Then
             ' A failed link only shows a warning; setup still continues and SelecionOK is still
             ' set.
@@ -154,7 +154,7 @@ Public Class FormDatosIniciales
                             tRta = "El registro en la web del desarrollador no ha sido completado satisfactoriamente."
                         Else
                             ' The code is stored as the original text, so leading zeros are kept.
-                            pConfiguracion.VerticalActual("CODIGO CLIENTE LANLETEC", "APLICACION", "TEXT") = tCodigo
+                            pConfiguracion.VerticalSet("CODIGO CLIENTE LANLETEC", "APLICACION", "TEXT") = tCodigo
                             tRta = "Registro en la web del desarrollador satisfactorio. Su código de cliente es " & tCodigo
                         End If
                     Else
@@ -272,7 +272,7 @@ Public Class FormDatosIniciales
                         ' vincularCon is set only if the company group was read. If not, the
                         ' fields stay as typed and no link is made.
                         vincularCon = "GesMePro"
-                        pConfiguracion.VerticalActual("BRINOLIX", "APLICACION", "TEXT", True) = 1
+                        pConfiguracion.VerticalSet("BRINOLIX", "APLICACION", "TEXT", True) = 1
                     End If
                 End If
             End If
@@ -309,8 +309,8 @@ Public Class FormDatosIniciales
                         Next
                         vincularCon = "Odonges"
                         ' Only this sibling turns off grouping of repeated items.
-                        pConfiguracion.VerticalActual("AGRUPAR ITEMS REPETIDOS EN DOCUMENTO", "APLICACION", "TEXT") = 0
-                        pConfiguracion.VerticalActual("BRINOLIX", "APLICACION", "TEXT", True) = 1
+                        pConfiguracion.VerticalSet("AGRUPAR ITEMS REPETIDOS EN DOCUMENTO", "APLICACION", "TEXT") = 0
+                        pConfiguracion.VerticalSet("BRINOLIX", "APLICACION", "TEXT", True) = 1
                     End If
                 End If
             End If
@@ -346,7 +346,7 @@ Public Class FormDatosIniciales
                             End If
                         Next
                         vincularCon = "GesMecanic"
-                        pConfiguracion.VerticalActual("BRINOLIX", "APLICACION", "TEXT", True) = 1
+                        pConfiguracion.VerticalSet("BRINOLIX", "APLICACION", "TEXT", True) = 1
                     End If
                 End If
             End If

@@ -44,7 +44,7 @@ Public Class FormRegistro
 
             ' activación correcta
 
-            pConfiguracion.Vertical("CLAVE SECUNDARIA", "_OCULTO", "TEXT", False) = usoRegistro.Encriptar(CodigoRecibido)
+            pConfiguracion.VerticalSet("CLAVE SECUNDARIA", "_OCULTO", "TEXT", False) = usoRegistro.Encriptar(CodigoRecibido)
 
             MsgBox("ACTIVACIÓN SATISFACTORIA." & vbNewLine & "El programa se cerrará. A continuación ejecútelo de nuevo para aplicar los cambios.", MsgBoxStyle.Information)
 

@@ -63,11 +63,10 @@ Public Class FormUsuarios
 
     Private Function CargarRegistros() As Boolean
 
-        Using dt As System.Data.DataTable = New DataTable()
+        Dim dt As System.Data.DataTable
             dt = DScomun.Tables("OPERARIOS")
 
             Me.Dgv.DataSource = dt
-        End Using
 
         ' Formatting runs once per form instance; later reloads rebind without re-hiding columns.
         If Me.GridFormateada = False Then FormateaGrid()
