@@ -2,7 +2,7 @@
 ' The program's App.config registers AccessFactory under the invariant name System.Data.OleDb. Its connection
 ' opens the file named by Data Source as a SQLite database through Mono.Data.Sqlite; its command rewrites the
 ' Access SQL that the program sends and SQLite lacks, and binds parameters by position as OLE DB does; its reader
-' gives the columns the .NET types the Access provider gives.
+' gives the columns the .NET types the Access provider gives; LIKE folds case as Access does.
 Imports System.Data
 Imports System.Data.Common
 Imports System.Globalization
@@ -40,6 +40,10 @@ Public Class AccessConnection
 
     Private cadena As String = ""
     Friend Interna As SqliteConnection
+
+    Shared Sub New()
+        SqliteFunction.RegisterFunction(GetType(AccessLike))
+    End Sub
 
     Public Overrides Property ConnectionString As String
         Get
@@ -111,6 +115,18 @@ Public Class AccessConnection
 
     Protected Overrides Function CreateDbCommand() As DbCommand
         Return New AccessCommand() With {.Connection = Me}
+    End Function
+End Class
+
+'  LIKE as Access compares text: without regard to case, accented letters and Ñ included (SQLite folds only A-Z).
+<SqliteFunction(Name:="like", Arguments:=2, FuncType:=FunctionType.Scalar)>
+Public Class AccessLike
+    Inherits SqliteFunction
+
+    Public Overrides Function Invoke(args() As Object) As Object
+        If TypeOf args(0) Is DBNull OrElse TypeOf args(1) Is DBNull Then Return DBNull.Value
+        Dim patron As String = "^" & Regex.Escape(Convert.ToString(args(0), CultureInfo.InvariantCulture)).Replace("%", ".*").Replace("_", ".") & "$"
+        Return If(Regex.IsMatch(Convert.ToString(args(1), CultureInfo.InvariantCulture), patron, RegexOptions.IgnoreCase Or RegexOptions.Singleline Or RegexOptions.CultureInvariant), 1L, 0L)
     End Function
 End Class
 
