@@ -1,8 +1,9 @@
 ' Stand-in for the Access (ACE OLE DB) engine, used where there is neither OLE DB nor ACE (builds off Windows).
-' The program's App.config registers AccessFactory under the invariant name System.Data.OleDb. Its connection
-' opens the file named by Data Source as a SQLite database through Mono.Data.Sqlite; its command rewrites the
-' Access SQL that the program sends and SQLite lacks, and binds parameters by position as OLE DB does; its reader
-' gives the columns the .NET types the Access provider gives; LIKE folds case as Access does.
+' The program's App.config registers AccessFactory under the invariant name AccessEngine (mono always lists its
+' own System.Data.OleDb first, with no OLE DB behind it, and no config can replace it). Its connection opens the
+' file named by Data Source as a SQLite database through Mono.Data.Sqlite; its command rewrites the Access SQL
+' that the program sends and SQLite lacks, and binds parameters by position as OLE DB does; its reader gives the
+' columns the .NET types the Access provider gives; LIKE folds case as Access does.
 Imports System.Data
 Imports System.Data.Common
 Imports System.Globalization
