@@ -20,9 +20,11 @@ Public Class ClassBD
     Private conexion As DbConnection = Nothing
     Private transaccion As DbTransaction = Nothing
 
+    ''' <summary>El proveedor "System.Data.OleDb", salvo que el ajuste ProveedorBD del archivo de configuración nombre otro.</summary>
     Private Shared ReadOnly Property Factoria As DbProviderFactory
         Get
-            Return DbProviderFactories.GetFactory("System.Data.OleDb")
+            Dim proveedor As String = System.Configuration.ConfigurationManager.AppSettings("ProveedorBD")
+            Return DbProviderFactories.GetFactory(If(String.IsNullOrEmpty(proveedor), "System.Data.OleDb", proveedor))
         End Get
     End Property
 
