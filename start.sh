@@ -19,12 +19,12 @@ dotnet build stubs/Compactador2012/Compactador2012.vbproj -nologo -v q -o "$DATA
 [ -f "$APP/SetupBrinoLix.xml" ] || cp src/SetupBrinoLix.xml "$APP/"
 if [ ! -f "$APP/Base/BrinoLixInicial.accdb" ] || [ src/BrinoLix.sql -nt "$APP/Base/BrinoLixInicial.accdb" ]; then
     rm -f "$APP/Base/BrinoLixInicial.accdb"
-    sqlite3 "$APP/Base/BrinoLixInicial.accdb" < src/BrinoLix.sql
+    sqlite3 "$APP/Base/BrinoLixInicial.accdb" < src/BrinoLix.sql >/dev/null
 fi
 [ -f "$APP/BrinoLix.accdb" ] || cp "$APP/Base/BrinoLixInicial.accdb" "$APP/BrinoLix.accdb"
 if [ -f src/BrinoLixDemo.sql ] && { [ ! -f "$APP/Base/BrinoLixDemo.accdb" ] || [ src/BrinoLixDemo.sql -nt "$APP/Base/BrinoLixDemo.accdb" ]; }; then
     rm -f "$APP/Base/BrinoLixDemo.accdb"
-    cat src/BrinoLix.sql src/BrinoLixDemo.sql | sqlite3 "$APP/Base/BrinoLixDemo.accdb"
+    cat src/BrinoLix.sql src/BrinoLixDemo.sql | sqlite3 "$APP/Base/BrinoLixDemo.accdb" >/dev/null
 fi
 
 cd src/bin/Debug/net48
