@@ -1,5 +1,5 @@
-''' <summary>The setup file of the station (SetupBrinoLix.xml) and the dates of the registration.</summary>
-Public Class SetupTests
+''' <summary>The setup file of the station (SetupBrinoLix.xml), the dates of the registration and the Excel import.</summary>
+Public Class InfraTests
 
     Private Sub EscribirSetup(carpeta As String, cuerpo As String)
         File.WriteAllText(carpeta & archivoSetup, "<?xml version=""1.0"" encoding=""utf-8""?><configuracion>" & cuerpo & "</configuracion>")
@@ -39,6 +39,13 @@ Public Class SetupTests
         Dim registro As New claseRegistro
         Assert.Equal(10, registro.DiasTrascurridosDesdeFecha(Today.AddDays(-10).ToString("ddMMyyyy")))
         Assert.Equal(0, registro.DiasTrascurridosDesdeFecha("3112"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportarListaLasHojasDelLibro()
+        NuevaBase()
+        Dim hojas As List(Of String) = New ClassImportar().SeleccionarExcel(Path.Combine(Raiz, "tests", "BrinoLix.Tests", "almacen.xlsx"))
+        Assert.Equal(New String() {"Articulos", "Proveedores"}, hojas)
     End Sub
 
 End Class
