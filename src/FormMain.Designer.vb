@@ -966,6 +966,7 @@ Partial Class FormMain
         Me.MenuApligescan.Size = New System.Drawing.Size(77, 20)
         Me.MenuApligescan.Text = "Apligescan"
         Me.MenuApligescan.Visible = False
+        Me.MenuLanletec = Me.MenuApligescan
         '
         'MenuUltimaFactura
         '
