@@ -27,24 +27,19 @@ Public Class ClassCaja
         Return " WHERE (IdTPV=@pIdTPV) AND (IdCierre=@pIdCierre)"
     End Function
 
-    Private Function Consultar(tabla As String) As Boolean
-        If dsBD IsNot Nothing AndAlso dsBD.Tables.Contains(tabla) Then dsBD.Tables.Remove(tabla)
-        Return EjecutarConsulta("LOCAL", tabla) IsNot Nothing
-    End Function
-
     Public Function ObtenerMovimientos() As Boolean
         comandoSql = "SELECT * FROM MOVIMIENTOS" & Filtro()
-        Return Consultar("MOVIMIENTOS_CIERRE")
+        Return EjecutarConsulta("LOCAL", "MOVIMIENTOS_CIERRE") IsNot Nothing
     End Function
 
     Public Function ObtenerDocumentosVentas() As Boolean
         comandoSql = "SELECT * FROM V_MOVIMIENTOS_VENTAS" & Filtro()
-        Return Consultar("V_MOVIMIENTOS_VENTAS")
+        Return EjecutarConsulta("LOCAL", "V_MOVIMIENTOS_VENTAS") IsNot Nothing
     End Function
 
     Public Function ObtenerDocumentosCompras() As Boolean
         comandoSql = "SELECT * FROM V_MOVIMIENTOS_COMPRAS" & Filtro()
-        Return Consultar("V_MOVIMIENTOS_COMPRAS")
+        Return EjecutarConsulta("LOCAL", "V_MOVIMIENTOS_COMPRAS") IsNot Nothing
     End Function
 
     Public Function ObtenerAplicacionesAnticipo() As Boolean
@@ -53,7 +48,7 @@ Public Class ClassCaja
             {{"@pTPVId", idTPV},
              {"@pDesde", fecha.Date},
              {"@pHasta", fecha.Date.AddDays(1)}}
-        Return Consultar("V_APLICACIONES_ANTICIPO")
+        Return EjecutarConsulta("LOCAL", "V_APLICACIONES_ANTICIPO") IsNot Nothing
     End Function
 
     ''' <summary>
@@ -127,7 +122,7 @@ Public Class ClassCaja
         listaParametros = New Dictionary(Of String, Object) From
             {{"@pDesde", desde.Date},
              {"@pHasta", hasta.Date.AddDays(1)}}
-        Return Consultar("V_CIERRES")
+        Return EjecutarConsulta("LOCAL", "V_CIERRES") IsNot Nothing
     End Function
 
 End Class

@@ -43,6 +43,7 @@ Public Class ClassTarjetaRegalo
             }
         ' A positive result is taken as the new card's Id.
         respComando = EjecutarComandoConTrasaccion(False, True, True, True, True, "")
+        CerrarConexion(True, respComando > 0)
         If respComando > 0 Then
             Tarjeta.Id = CInt(respComando)
             Return True
