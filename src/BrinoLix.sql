@@ -646,6 +646,13 @@ SELECT T.Id, T.NumTarjeta, T.IdCliente, T.IdFactura, T.Alta, T.Vencimiento, C.No
        T.Beneficiario, T.Importe, T.Saldo
 FROM TARJETAS_REGALO AS T LEFT JOIN CLIENTES AS C ON C.Id=T.IdCliente;
 
+-- Bonos con las unidades que quedan por consumir (líneas de factura con ContraIdBonoDetalle).
+CREATE VIEW V_BONOS AS
+SELECT B.Id, B.NumBono, B.Fecha, B.IdCliente, C.NombreRazon AS Cliente, B.Concepto, B.Importe, B.IdFactura,
+       (SELECT IFNULL(SUM(D.Cantidad),0) FROM BONOS_DETALLE AS D WHERE D.IdBono=B.Id)
+       - (SELECT IFNULL(SUM(L.Cantidad),0) FROM D_FACTURAS_LINEAS AS L INNER JOIN BONOS_DETALLE AS D ON D.Id=L.ContraIdBonoDetalle WHERE D.IdBono=B.Id) AS Pendiente
+FROM BONOS AS B LEFT JOIN CLIENTES AS C ON C.Id=B.IdCliente;
+
 -- ---------------------------------------------------------------------------------------------
 -- Rows the first start needs. The first run itself writes the company data (DATOS EMPRESA) and
 -- the licence key (CLAVE PRIMARIA); the first computer takes a free station, the administrator
