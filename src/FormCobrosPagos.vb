@@ -106,7 +106,6 @@ Public Class FormCobrosPagos
     ''' paid or collected (negative for a refund); the stored amount carries the document's sign.
     ''' </summary>
     Private Sub ButtonAnotar_Click(sender As Object, e As EventArgs) Handles ButtonAnotar.Click
-        If Not ComprobarLicenciaUso() Then Exit Sub
         Dim importe As Single = 0
         If Not Single.TryParse(TextBoxImporte.Text.Replace(".", ","), importe) OrElse Math.Round(importe, gNumDecimales) = 0 Then
             Mensajin("IMPORTE NO VÁLIDO")

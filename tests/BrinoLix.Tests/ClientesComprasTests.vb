@@ -1,0 +1,133 @@
+''' <summary>Customers (ClassClientes), purchases (ClassCompra) and the payments dialog (FormCobrosPagos).</summary>
+Public Class ClientesComprasTests
+
+    Private Function NuevoCliente(nombre As String, nif As String, Optional activo As Boolean = True) As ClassClientes
+        Dim c As New ClassClientes
+        c.localUsuarioId = 1
+        c.entidad.NombreRazon = nombre
+        c.entidad.Nif = nif
+        c.entidad.Activo = activo
+        Assert.True(c.InsertarCliente())
+        Return c
+    End Function
+
+    Private Function Escalar(sql As String) As Object
+        Dim bd As New ClassBD
+        bd.comandoSql = sql
+        Return bd.EjecutarEscalar()
+    End Function
+
+    <Fact>
+    Public Sub ClienteSeInsertaLeeYActualiza()
+        NuevaBase()
+        Dim id As Integer = NuevoCliente("GARCÍA LÓPEZ, ANA", "12345678Z").entidad.Id
+        Dim c As New ClassClientes
+        c.entidad.Id = id
+        Assert.True(c.ObtenerCliente())
+        Assert.Equal("GARCÍA LÓPEZ, ANA", c.entidad.NombreRazon)
+        c.entidad.Descuento = 5
+        c.entidad.Localidad = "ARUCAS"
+        Assert.True(c.ActualizarCliente())
+        Dim r As New ClassClientes
+        r.entidad.Id = id
+        Assert.True(r.ObtenerCliente())
+        Assert.Equal(5.0F, r.entidad.Descuento)
+        Assert.Equal("ARUCAS", r.entidad.Localidad)
+        Assert.Equal(0.0F, r.entidad.ImportePendiente)
+    End Sub
+
+    <Fact>
+    Public Sub NifRepetidoSoloCuentaEnOtroCliente()
+        NuevaBase()
+        Dim existente As ClassClientes = NuevoCliente("UNO", "11111111H")
+        Dim nuevo As New ClassClientes
+        nuevo.entidad.Nif = "11111111H"
+        Assert.True(nuevo.ComprobarExistenciaCliente())
+        Assert.False(existente.ComprobarExistenciaCliente())
+    End Sub
+
+    <Fact>
+    Public Sub ObtenerBajasDaSoloLosInactivos()
+        NuevaBase()
+        NuevoCliente("ACTIVO", "")
+        Dim baja As Integer = NuevoCliente("DE BAJA", "", False).entidad.Id
+        Dim dt As DataTable = New ClassClientes().ObtenerBajas()
+        Assert.Equal(1, dt.Rows.Count)
+        Assert.Equal(baja, CInt(dt.Rows(0)("Id")))
+        Assert.Equal("DE BAJA", CStr(dt.Rows(0)("Razón")))
+    End Sub
+
+    ''' <summary>Article 1 (code EXIST, stock 10) and a purchase of 5 of it plus 3 of an unknown code NUEVO.</summary>
+    Private Function GrabarCompra() As ClassCompra
+        NuevaBase()
+        Assert.True(CrearTablaLineasDocumentos())
+        Dim bd As New ClassBD
+        bd.comandoSql = "INSERT INTO ALMACEN (Codigo, IdAlmacen, Descripcion, Stock, IdFamilia, IdSubFamilia, PC, ControlStock, Tipo) VALUES (@p1, 1, @p2, 10, 1, 1, 2, True, 0)"
+        bd.listaParametros = New Dictionary(Of String, Object) From {{"@p1", "EXIST"}, {"@p2", "EXISTENTE"}}
+        Dim idArticulo As Integer = bd.EjecutarComando(True)
+        Assert.True(idArticulo > 0)
+
+        Dim compra As New ClassCompra
+        With compra.entidad
+            .NumFactura = "FP-77"
+            .Fecha = Today
+            .Concepto = "COMPRA"
+            .LineasDocumento = DScomun.Tables("LINEAS_COMPRA").Clone
+            For Each l In {New Object() {idArticulo, "EXIST", 5, 20}, New Object() {0, "NUEVO", 3, 10}}
+                Dim r As DataRow = .LineasDocumento.NewRow
+                r("Id") = 0 : r("IdDocumento") = 0 : r("IdArticulo") = l(0) : r("Codigo") = l(1)
+                r("IdReferencia") = 0 : r("Referencia") = "" : r("Concepto") = l(1)
+                r("Cantidad") = l(2) : r("PC") = 2 : r("Descuento") = 0 : r("Impuesto") = 7 : r("Importe") = l(3)
+                .LineasDocumento.Rows.Add(r)
+            Next
+            .ListaBasesImponibles = New List(Of ClassBaseImponible) From {New ClassBaseImponible With {.Base = 30, .Tipo = 7, .Impuesto = 2.1}}
+            .Total = 32.1
+            .Pendiente = 32.1
+        End With
+        Assert.True(compra.GrabarNuevoDocumento())
+        Return compra
+    End Function
+
+    <Fact>
+    Public Sub CompraGrabaLineasStockYBases()
+        Dim compra As ClassCompra = GrabarCompra()
+        Dim id As Integer = compra.entidad.Id
+        Assert.StartsWith("C", compra.entidad.NumDocumento)
+        Assert.Equal(2L, CLng(Escalar("SELECT COUNT(*) FROM D_COMPRAS_LINEAS WHERE IdDocumento=" & id)))
+        Assert.Equal(15.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Codigo='EXIST'")))
+        Assert.Equal(3.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Codigo='NUEVO'")))
+        Assert.Equal(30.0, CDbl(Escalar("SELECT Base FROM D_IMPUESTOS_COMPRAS WHERE IdDocumento=" & id)), 2)
+    End Sub
+
+    <Fact>
+    Public Sub PagoAnotadoYBorradoCambiaPendiente()
+        Dim compra As ClassCompra = GrabarCompra()
+        dicFormas = New Dictionary(Of Integer, String) From {{1, "EFECTIVO"}}
+        Dim f As New FormCobrosPagos With {.vieneDesde = "C", .total = 32.1, .pendiente = 32.1, .idDocumento = compra.entidad.Id, .idUsuario = 1}
+        f.Show()
+        f.Controls.Find("TextBoxImporte", True)(0).Text = "12,10"
+        CType(f.Controls.Find("ButtonAnotar", True)(0), Button).PerformClick()
+        Assert.Equal(20.0F, f.pendiente)
+        Assert.Equal(20.0, CDbl(Escalar("SELECT Pendiente FROM D_COMPRAS WHERE Id=" & compra.entidad.Id)), 2)
+        Assert.Equal(-12.1, CDbl(Escalar("SELECT Importe FROM MOVIMIENTOS WHERE TipoDoc='C'")), 2)
+
+        Respuesta = DialogResult.Yes
+        CType(f.Controls.Find("ButtonBorrar", True)(0), Button).PerformClick()
+        Assert.Equal(32.1F, f.pendiente)
+        Assert.Single(f.listaAsientosBorrados)
+        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM MOVIMIENTOS")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub BorrarCompraDevuelveElStock()
+        Dim compra As ClassCompra = GrabarCompra()
+        Dim borrar As New ClassCompra
+        borrar.entidad.Id = compra.entidad.Id
+        Assert.True(borrar.EliminarDocumento())
+        Assert.Equal(10.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Codigo='EXIST'")))
+        Assert.Equal(0.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Codigo='NUEVO'")))
+        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM D_COMPRAS")))
+    End Sub
+
+End Class
