@@ -324,6 +324,7 @@ Public Class ClassCompra
         Else
             nuevoPrecio = Math.Round(((stockAnterior * pcAnterior) + (cantidad * precio)) / nuevoStock, 2)
         End If
+        If nuevoStock = 0 Then nuevoPrecio = pcAnterior
 
         listaParametros = New Dictionary(Of String, Object)
 

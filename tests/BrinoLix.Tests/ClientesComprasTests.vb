@@ -60,8 +60,9 @@ Public Class ClientesComprasTests
     ''' <summary>Article 1 (code EXIST, stock 10) and a purchase of 5 of it plus 3 of an unknown code NUEVO.</summary>
     Private Function GrabarCompra() As ClassCompra
         NuevaBase()
-        Assert.True(CrearTablaLineasDocumentos())
         Dim bd As New ClassBD
+        bd.comandoSql = "SELECT * FROM D_COMPRAS_LINEAS WHERE Id=0"
+        Assert.NotNull(bd.EjecutarConsulta("COMUN", "LINEAS_COMPRA"))
         bd.comandoSql = "INSERT INTO ALMACEN (Codigo, IdAlmacen, Descripcion, Stock, IdFamilia, IdSubFamilia, PC, ControlStock, Tipo) VALUES (@p1, 1, @p2, 10, 1, 1, 2, True, 0)"
         bd.listaParametros = New Dictionary(Of String, Object) From {{"@p1", "EXIST"}, {"@p2", "EXISTENTE"}}
         Dim idArticulo As Integer = bd.EjecutarComando(True)
@@ -105,14 +106,14 @@ Public Class ClientesComprasTests
         dicFormas = New Dictionary(Of Integer, String) From {{1, "EFECTIVO"}}
         Dim f As New FormCobrosPagos With {.vieneDesde = "C", .total = 32.1, .pendiente = 32.1, .idDocumento = compra.entidad.Id, .idUsuario = 1}
         f.Show()
-        f.Controls.Find("TextBoxImporte", True)(0).Text = "12,10"
-        CType(f.Controls.Find("ButtonAnotar", True)(0), Button).PerformClick()
+        f.TextBoxImporte.Text = "12,10"
+        f.ButtonAnotar.PerformClick()
         Assert.Equal(20.0F, f.pendiente)
         Assert.Equal(20.0, CDbl(Escalar("SELECT Pendiente FROM D_COMPRAS WHERE Id=" & compra.entidad.Id)), 2)
         Assert.Equal(-12.1, CDbl(Escalar("SELECT Importe FROM MOVIMIENTOS WHERE TipoDoc='C'")), 2)
 
         Respuesta = DialogResult.Yes
-        CType(f.Controls.Find("ButtonBorrar", True)(0), Button).PerformClick()
+        f.ButtonBorrar.PerformClick()
         Assert.Equal(32.1F, f.pendiente)
         Assert.Single(f.listaAsientosBorrados)
         Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM MOVIMIENTOS")))
