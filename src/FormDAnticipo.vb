@@ -996,8 +996,8 @@ Public Class FormDAnticipo
             LabelFecha.Visible = True
         Else
             Me.Cursor = Cursors.WaitCursor
+            cFactura.entidad.Fecha = fecha
             If cFactura.ActualizarFecha() Then
-                cFactura.entidad.Fecha = fecha
                 LabelFecha.Text = cFactura.entidad.Fecha.ToShortDateString
             Else
                 Mensajin("ERROR AL MODIFICAR LA FECHA DEL DOCUMENTO")
