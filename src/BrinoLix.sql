@@ -344,6 +344,15 @@ CREATE TABLE D_IMPUESTOS_COMPRAS (
     Importe SINGLE NOT NULL DEFAULT 0
 );
 
+-- Tax bases per invoice (ClassFactura), like D_IMPUESTOS_COMPRAS.
+CREATE TABLE D_IMPUESTOS_FACTURAS (
+    Id INTEGER PRIMARY KEY AUTOINCREMENT,
+    IdDocumento INTEGER NOT NULL,
+    Base SINGLE NOT NULL DEFAULT 0,
+    Porcentaje SINGLE NOT NULL DEFAULT 0,
+    Importe SINGLE NOT NULL DEFAULT 0
+);
+
 -- ---------------------------------------------------------------------------------------------
 -- Payments, cash closings, advances, gift cards, bonuses
 -- ---------------------------------------------------------------------------------------------
