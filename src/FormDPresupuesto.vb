@@ -242,9 +242,18 @@ Public Class FormDPresupuesto
     End Sub
 
     Private Sub ButtonLineaAlmacen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonLineaAlmacen.Click
+        BuscarEnAlmacen("")
+    End Sub
+
+    ''' <summary>
+    ''' Rellena la línea con el artículo elegido en el almacén, al precio del tipo de PVP del cliente
+    ''' (PVP1 si ese precio es 0).
+    ''' </summary>
+    Private Sub BuscarEnAlmacen(ByVal cadena As String)
         Me.Cursor = Cursors.WaitCursor
         Dim formListado As New FormAlmacen
         formListado.quienLlama = "VENTAS"
+        formListado.cadenaBusqueda = cadena
         formListado.modoCaptura = True
         formListado.ShowDialog()
 
@@ -255,38 +264,30 @@ Public Class FormDPresupuesto
                 .Concepto = CStr(formListado.RegistroSeleccionado.Cells("Descripcion").Value)
                 .Cantidad = formListado.cantidad
                 .PC = CSng(formListado.RegistroSeleccionado.Cells("PC").Value)
-
-                Select Case Me.clienteTipoPVP
-                    Case 1
-                        .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP1").Value)
-                    Case 2
-                        .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP2").Value)
-                    Case 3
-                        .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP3").Value)
-                    Case 4
-                        .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP4").Value)
-                End Select
+                If clienteTipoPVP >= 1 And clienteTipoPVP <= 4 Then .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP" & clienteTipoPVP).Value)
                 'si el precio del cliente es 0, se toma el PVP1
                 If .PVP = 0 Then .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP1").Value)
                 .Impuesto = CSng(formListado.RegistroSeleccionado.Cells("IgicVenta").Value)
             End With
-
-            Me.TextBoxCodigo.Text = cLinea.Codigo
-            Me.TextBoxConcepto.Text = cLinea.Concepto
-            Me.TextBoxCantidad.Tag = cLinea.Cantidad
-            Me.TextBoxCantidad.Text = cLinea.Cantidad
-            Me.TextBoxPVP.Tag = cLinea.PVP
-            Me.TextBoxPVP.Text = cLinea.PVP.ToString
-            Me.TextBoxDto.Tag = 0
-            Me.TextBoxDto.Text = "0"
-            Me.ComboBoxImpuesto.SelectedItem = cLinea.Impuesto
-            PresentaImporteLinea()
-
+            PresentarLineaArticulo()
             Me.ButtonLineaAceptar.Focus()
         End If
 
         formListado.Dispose()
         Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub PresentarLineaArticulo()
+        Me.TextBoxCodigo.Text = cLinea.Codigo
+        Me.TextBoxConcepto.Text = cLinea.Concepto
+        Me.TextBoxCantidad.Tag = cLinea.Cantidad
+        Me.TextBoxCantidad.Text = cLinea.Cantidad
+        Me.TextBoxPVP.Tag = cLinea.PVP
+        Me.TextBoxPVP.Text = cLinea.PVP.ToString
+        Me.TextBoxDto.Tag = 0
+        Me.TextBoxDto.Text = "0"
+        Me.ComboBoxImpuesto.SelectedItem = cLinea.Impuesto
+        PresentaImporteLinea()
     End Sub
 
     Private Function CalcularLinea() As Boolean
@@ -1275,36 +1276,11 @@ Public Class FormDPresupuesto
         tb.BackColor = Color.White
         Me.Cursor = Cursors.Default
     End Sub
-    Private Sub TextBoxCodigo_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxCodigo.GotFocus
-        CType(sender, TextBox).BackColor = Color.Yellow
+    Private Sub Control_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxCodigo.GotFocus, TextBoxConcepto.GotFocus, TextBoxCantidad.GotFocus, TextBoxPVP.GotFocus, TextBoxDto.GotFocus, ComboBoxImpuesto.GotFocus, TextBoxDtoGlobal.GotFocus
+        CType(sender, Control).BackColor = Color.Yellow
     End Sub
-
-    Private Sub TextBoxCodigo_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxCodigo.LostFocus
-        CType(sender, TextBox).BackColor = Color.White
-    End Sub
-    Private Sub TextBoxConcepto_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxConcepto.GotFocus
-        CType(sender, TextBox).BackColor = Color.Yellow
-    End Sub
-    Private Sub TextBoxConcepto_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxConcepto.LostFocus
-        CType(sender, TextBox).BackColor = Color.White
-    End Sub
-    Private Sub TextBoxCantidad_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxCantidad.GotFocus
-        CType(sender, TextBox).BackColor = Color.Yellow
-    End Sub
-    Private Sub TextBoxPVP_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxPVP.GotFocus
-        CType(sender, TextBox).BackColor = Color.Yellow
-    End Sub
-    Private Sub TextBoxDto_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxDto.GotFocus
-        CType(sender, TextBox).BackColor = Color.Yellow
-    End Sub
-    Private Sub ComboBoxImpuesto_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBoxImpuesto.GotFocus
-        CType(sender, ComboBox).BackColor = Color.Yellow
-    End Sub
-    Private Sub ComboBoxImpuesto_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBoxImpuesto.LostFocus
-        CType(sender, ComboBox).BackColor = Color.White
-    End Sub
-    Private Sub TextBoxDtoGlobal_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxDtoGlobal.GotFocus
-        CType(sender, TextBox).BackColor = Color.Yellow
+    Private Sub Control_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxCodigo.LostFocus, TextBoxConcepto.LostFocus, ComboBoxImpuesto.LostFocus
+        CType(sender, Control).BackColor = Color.White
     End Sub
 
     Private Sub TextBoxCodigo_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles TextBoxCodigo.KeyUp
@@ -1351,17 +1327,7 @@ Public Class FormDPresupuesto
                 End Select
                 .Impuesto = cAlmacen.entidad.IgicVenta
             End With
-
-            Me.TextBoxCodigo.Text = cLinea.Codigo
-            Me.TextBoxConcepto.Text = cLinea.Concepto
-            Me.TextBoxCantidad.Tag = cLinea.Cantidad
-            Me.TextBoxCantidad.Text = cLinea.Cantidad
-            Me.TextBoxPVP.Tag = cLinea.PVP
-            Me.TextBoxPVP.Text = cLinea.PVP.ToString
-            Me.TextBoxDto.Tag = 0
-            Me.TextBoxDto.Text = "0"
-            Me.ComboBoxImpuesto.SelectedItem = cLinea.Impuesto
-            PresentaImporteLinea()
+            PresentarLineaArticulo()
         End If
         Return haEncontrado
     End Function
@@ -1389,51 +1355,7 @@ Public Class FormDPresupuesto
     Private Sub TextBoxConcepto_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles TextBoxConcepto.KeyUp
         Dim lita As String = CType(sender, TextBox).Text.Trim
         If e.KeyCode = Keys.Enter AndAlso (lita.Length > 0 And cLinea.IdArticulo = 0) Then
-            Me.Cursor = Cursors.WaitCursor
-
-            Dim formListado As New FormAlmacen
-            formListado.quienLlama = "VENTAS"
-            formListado.cadenaBusqueda = lita
-            formListado.modoCaptura = True
-            formListado.ShowDialog()
-
-            If Not formListado.RegistroSeleccionado Is Nothing Then
-                With cLinea
-                    .IdArticulo = CInt(formListado.RegistroSeleccionado.Cells("Id").Value)
-                    .Codigo = CStr(formListado.RegistroSeleccionado.Cells("Codigo").Value)
-                    .Concepto = CStr(formListado.RegistroSeleccionado.Cells("Descripcion").Value)
-                    .Cantidad = formListado.cantidad
-                    .PC = CSng(formListado.RegistroSeleccionado.Cells("PC").Value)
-
-                    Select Case Me.clienteTipoPVP
-                        Case 1
-                            .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP1").Value)
-                        Case 2
-                            .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP2").Value)
-                        Case 3
-                            .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP3").Value)
-                        Case 4
-                            .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP4").Value)
-                    End Select
-                    .Impuesto = CSng(formListado.RegistroSeleccionado.Cells("IgicVenta").Value)
-                End With
-
-                Me.TextBoxCodigo.Text = cLinea.Codigo
-                Me.TextBoxConcepto.Text = cLinea.Concepto
-                Me.TextBoxCantidad.Tag = cLinea.Cantidad
-                Me.TextBoxCantidad.Text = cLinea.Cantidad
-                Me.TextBoxPVP.Tag = cLinea.PVP
-                Me.TextBoxPVP.Text = cLinea.PVP.ToString
-                Me.TextBoxDto.Tag = 0
-                Me.TextBoxDto.Text = "0"
-                Me.ComboBoxImpuesto.SelectedItem = cLinea.Impuesto
-                PresentaImporteLinea()
-
-                Me.ButtonLineaAceptar.Focus()
-            End If
-
-            formListado.Dispose()
-            Me.Cursor = Cursors.Default
+            BuscarEnAlmacen(lita)
         End If
     End Sub
 
