@@ -323,7 +323,7 @@ Public Class FormClientes
                 End If
 
             Case "Correo"
-                CargarRegistros("eMail", txtBuscar)
+                CargarRegistros("Correo", txtBuscar)
             Case "Observaciones"
                 CargarRegistros("Observaciones", txtBuscar)
             Case "Móvil"

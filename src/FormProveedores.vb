@@ -251,7 +251,7 @@ Public Class FormProveedores
                     Mensajin("SE ESPERA UN NÚMERO")
                 End If
             Case "Correo"
-                CargarRegistros("eMail", cadenaBuscar)
+                CargarRegistros("Correo", cadenaBuscar)
             Case "Observaciones"
                 CargarRegistros("Observaciones", cadenaBuscar)
             Case "Móvil"
