@@ -55,10 +55,15 @@ Public Class ClassBD
         Dim dt As New DataTable(If(String.IsNullOrEmpty(nombreTabla), "TABLA", nombreTabla))
         Using da As DbDataAdapter = Factoria.CreateDataAdapter()
             da.SelectCommand = cmd
-            If clavePrimaria Then da.MissingSchemaAction = MissingSchemaAction.AddWithKey
             da.Fill(dt)
         End Using
-        If clavePrimaria AndAlso dt.Columns.Count > 0 Then dt.PrimaryKey = New DataColumn() {dt.Columns(0)}
+        If clavePrimaria AndAlso dt.Columns.Count > 0 Then
+            ' The key is the AutoNumber: a row added in a grid takes a provisional negative Id until it is saved.
+            dt.Columns(0).AutoIncrement = True
+            dt.Columns(0).AutoIncrementSeed = -1
+            dt.Columns(0).AutoIncrementStep = -1
+            dt.PrimaryKey = New DataColumn() {dt.Columns(0)}
+        End If
         Return dt
     End Function
 

@@ -24,8 +24,9 @@ Public Class DocumentosAlmacenTests
         t.Rows.Add(r)
         Respuesta = DialogResult.Yes
         f.Close()
-        Assert.Contains("TORNILLERIA", Mensajes.First() & CStr(Escalar("SELECT Descripcion FROM FAMILIAS WHERE Id=2")))
-        Assert.Equal(2, DScomun.Tables("FAMILIAS").Rows.Count)
+        Assert.Equal("Hay cambios ¿Desea guardar estos cambios?", Mensajes.Single())
+        Assert.Equal("TORNILLERIA", Escalar("SELECT Descripcion FROM FAMILIAS WHERE Id=2"))
+        Assert.Equal("TORNILLERIA", dicFamilias(2))
     End Sub
 
 End Class
