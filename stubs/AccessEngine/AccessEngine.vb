@@ -269,7 +269,7 @@ Public Class AccessCommand
         Return v
     End Function
 
-    ' Access SQL to SQLite: SELECT [DISTINCT] TOP n, DELETE * FROM, #date# literals, @@IDENTITY, table-qualified SET
+    ' Access SQL to SQLite: SELECT [DISTINCT] TOP n, DELETE * FROM, #date# literals, @@IDENTITY, / as real division, table-qualified SET
     ' targets. Each distinct @name (each ?) becomes @pN, N its order of first appearance; total is how many.
     Friend Shared Function Traducir(sql As String, ByRef total As Integer) As String
         Dim literales As New List(Of String)
@@ -283,6 +283,7 @@ Public Class AccessCommand
         s = Regex.Replace(s, "#(\d{1,4}[-/]\d{1,2}[-/]\d{1,4}(?:\s+\d{1,2}:\d{2}(?::\d{2})?(?:\s*[AP]M)?)?)#",
                           Function(m) "'" & Date.Parse(m.Groups(1).Value, CultureInfo.InvariantCulture).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) & "'",
                           RegexOptions.IgnoreCase)
+        s = s.Replace("/", "*1.0/")     ' Access divides as floating point; SQLite would truncate two whole numbers
         Dim top As Match = Regex.Match(s, "^(\s*SELECT\s+(?:DISTINCT\s+)?)TOP\s+(\d+)\s+", RegexOptions.IgnoreCase)
         If top.Success Then s = top.Groups(1).Value & s.Substring(top.Length).TrimEnd(" "c, ";"c, ChrW(13), ChrW(10)) & " LIMIT " & top.Groups(2).Value
         If Regex.IsMatch(s, "^\s*UPDATE\s", RegexOptions.IgnoreCase) Then

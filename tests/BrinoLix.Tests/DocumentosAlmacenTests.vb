@@ -29,4 +29,36 @@ Public Class DocumentosAlmacenTests
         Assert.Equal("TORNILLERIA", dicFamilias(2))
     End Sub
 
+    Private Function NuevoArticulo(codigo As String, pc As Object, stock As Single, Optional minimo As Single = 0, Optional igicCompra As Single = 0) As Integer
+        Dim bd As New ClassBD With {.comandoSql = "INSERT INTO ALMACEN (Codigo, IdAlmacen, Descripcion, Stock, StockMinimo, IdFamilia, IdSubFamilia, PC, IgicCompra, ControlStock, Tipo) VALUES (@p1, 1, @p2, @p3, @p4, 1, 1, @p5, @p6, True, 0)",
+                                    .listaParametros = New Dictionary(Of String, Object) From {{"@p1", codigo}, {"@p2", "ARTICULO " & codigo}, {"@p3", stock}, {"@p4", minimo}, {"@p5", pc}, {"@p6", igicCompra}}}
+        Return bd.EjecutarComando(True)
+    End Function
+
+    <Fact>
+    Public Sub ActualizarPreciosPoneElPvp1SobreElCoste()
+        NuevaBase()
+        Dim entero As Integer = NuevoArticulo("T6", 3, 50)
+        Dim conImpuesto As Integer = NuevoArticulo("P1", 10, 4, 0, 7)
+        Dim f As New FormActualizarPrecios
+        f.Show()
+        f.TextBoxPorcentaje.Text = "25"
+        f.ButtonProcesar.PerformClick()
+        Assert.Equal(3.75, CDbl(Escalar("SELECT PVP1 FROM ALMACEN WHERE Id=" & entero)), 3)
+        Assert.Equal(12.5, CDbl(Escalar("SELECT PVP1 FROM ALMACEN WHERE Id=" & conImpuesto)), 3)
+
+        ' PC total: the purchase tax is added on the cost as well.
+        f.ComboBoxPrecio.SelectedIndex = 1
+        f.TextBoxPorcentaje.Text = "20"
+        f.ButtonProcesar.PerformClick()
+        Assert.Equal(12.7, CDbl(Escalar("SELECT PVP1 FROM ALMACEN WHERE Id=" & conImpuesto)), 3)
+
+        ' No valid percentage: nothing changes.
+        f.TextBoxPorcentaje.Text = "X"
+        f.ButtonProcesar.PerformClick()
+        Assert.Equal("PORCENTAJE NO VÁLIDO", f.LabelMensajin.Text)
+        Assert.Equal(12.7, CDbl(Escalar("SELECT PVP1 FROM ALMACEN WHERE Id=" & conImpuesto)), 3)
+        f.Close()
+    End Sub
+
 End Class
