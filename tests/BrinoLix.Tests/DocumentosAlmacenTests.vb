@@ -61,4 +61,199 @@ Public Class DocumentosAlmacenTests
         f.Close()
     End Sub
 
+    Private Sub Ejecutar(sql As String)
+        Dim bd As New ClassBD With {.comandoSql = sql}
+        Assert.True(bd.EjecutarComando() > 0)
+    End Sub
+
+    ''' <summary>A saved delivery note of 3 of an article with stock 10, as FormDAlbaran leaves it.</summary>
+    Private Function AlbaranGrabado(idArticulo As Integer) As ClassAlbaran
+        Dim bd As New ClassBD With {.comandoSql = "SELECT * FROM D_ALBARANES_LINEAS WHERE Id=0"}
+        Dim albaran As New ClassAlbaran
+        albaran.entidad.IdCliente = 1
+        albaran.entidad.Fecha = Today
+        albaran.entidad.LineasDocumento = bd.EjecutarConsulta()
+        albaran.entidad.LineasDocumento.Rows.Add(Nothing, 0, idArticulo, "T6", "TORNILLO", 3, 1, 2, 0, 0, 6, "")
+        albaran.entidad.Total = 6
+        Assert.True(albaran.GrabarNuevoDocumento())
+        Return albaran
+    End Function
+
+    <Fact>
+    Public Sub AlbaranModificadoYBorradoDevuelveElStock()
+        NuevaBase()
+        Dim idArticulo As Integer = NuevoArticulo("T6", 1, 10)
+        Dim albaran As ClassAlbaran = AlbaranGrabado(idArticulo)
+        Assert.Equal(7.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+
+        ' The line goes from 3 to 1: two come back to the store.
+        Dim antes As New ClassEntidadLinea With {.Id = CInt(Escalar("SELECT Id FROM D_ALBARANES_LINEAS")), .IdArticulo = idArticulo,
+                                                 .Codigo = "T6", .Concepto = "TORNILLO", .Cantidad = 3, .PC = 1, .PVP = 2, .Importe = 6}
+        Dim despues As New ClassEntidadLinea With {.Id = antes.Id, .IdArticulo = idArticulo, .Codigo = "T6", .Concepto = "TORNILLO",
+                                                   .Cantidad = 1, .PC = 1, .PVP = 2, .Importe = 2}
+        albaran.entidad.Total = 2
+        Assert.True(albaran.ActualizarLinea(despues, antes))
+        Assert.Equal(9.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(1.0, CDbl(Escalar("SELECT Cantidad FROM D_ALBARANES_LINEAS")))
+        Assert.Equal(2.0, CDbl(Escalar("SELECT Total FROM D_ALBARANES")))
+
+        ' Deleting the note gives back the rest and leaves no lines; a note already gone is refused.
+        Dim borrar As New ClassAlbaran
+        borrar.entidad.Id = albaran.entidad.Id
+        Assert.True(borrar.EliminarDocumento())
+        Assert.Equal(10.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM D_ALBARANES_LINEAS")))
+        Assert.False(borrar.EliminarDocumento())
+    End Sub
+
+    <Fact>
+    Public Sub LineaBorradaDeUnAlbaranDevuelveSuStock()
+        NuevaBase()
+        Dim idArticulo As Integer = NuevoArticulo("T6", 1, 10)
+        Dim albaran As ClassAlbaran = AlbaranGrabado(idArticulo)
+        albaran.entidad.Total = 0
+        albaran.entidad.Concepto = ""
+        Dim linea As New ClassEntidadLinea With {.Id = CInt(Escalar("SELECT Id FROM D_ALBARANES_LINEAS")), .IdArticulo = idArticulo, .Cantidad = 3}
+        Assert.True(albaran.EliminarLinea(linea))
+        Assert.Equal(10.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(0.0, CDbl(Escalar("SELECT Total FROM D_ALBARANES")))
+
+        ' A line already gone changes nothing.
+        Assert.False(albaran.EliminarLinea(linea))
+        Assert.Equal(10.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+    End Sub
+
+    <Fact>
+    Public Sub ConsultaDeAlbaranesSumaYBorraElElegido()
+        NuevaBase()
+        Dim idArticulo As Integer = NuevoArticulo("T6", 1, 10)
+        Dim primero As ClassAlbaran = AlbaranGrabado(idArticulo)
+        AlbaranGrabado(idArticulo)
+        Dim f As New FormConsultaDocumentos With {.TipoDocumento = "A"}
+        f.Show()
+        Assert.Equal(2, f.DgvDocumentos.Rows.Count)
+        Assert.Equal(12.0F.ToString("c"), f.LabelTotalImporte.Text)
+
+        f.DgvDocumentos.CurrentCell = f.DgvDocumentos.Rows(1).Cells("Fecha")
+        Respuesta = DialogResult.Yes
+        f.ButtonBorrar.PerformClick()
+        Assert.Single(Mensajes)
+        Assert.Equal(CLng(primero.entidad.Id), CLng(Escalar("SELECT Id FROM D_ALBARANES")))
+        Assert.Equal(7.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(1, f.DgvDocumentos.Rows.Count)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PendientesDeUnClienteSoloSusFacturasConSaldo()
+        Base()
+        Ejecutar("INSERT INTO CLIENTES (NombreRazon, Activo) VALUES ('ANA', True)")
+        Ejecutar("INSERT INTO D_FACTURAS (NumDocumento, Fecha, IdCliente, Cliente, Total, Pendiente) VALUES ('F1', '2026-01-10 00:00:00', 2, 'ANA', 100, 40)")
+        Ejecutar("INSERT INTO D_FACTURAS (NumDocumento, Fecha, IdCliente, Cliente, Total, Pendiente) VALUES ('F2', '2026-01-11 00:00:00', 2, 'ANA', 50, 0)")
+        Ejecutar("INSERT INTO D_FACTURAS (NumDocumento, Fecha, IdCliente, Cliente, Total, Pendiente) VALUES ('F3', '2026-01-12 00:00:00', 1, 'CONTADO', 30, 30)")
+
+        Dim f As New FormDocumentosPendientes With {.TipoDocumento = "F", .TitularId = 2, .TitularNombre = "ANA"}
+        f.Show()
+        Assert.Equal(1, f.DgvDocumentos.Rows.Count)
+        Assert.Equal("F1", CStr(f.DgvDocumentos.Rows(0).Cells("Documento").Value))
+        Assert.Equal(40.0F.ToString("c"), f.LabelTotalPendiente.Text)
+        f.Close()
+
+        Dim todos As New FormDocumentosPendientes With {.TipoDocumento = "F"}
+        todos.Show()
+        Assert.Equal(2, todos.DgvDocumentos.Rows.Count)
+        Assert.Equal(70.0F.ToString("c"), todos.LabelTotalPendiente.Text)
+        todos.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ProveedorGrabadoEncontradoYListadoDeBaja()
+        NuevaBase()
+        UsuarioApp = New ClassEntidadUsuario With {.Id = 1}
+        Dim p As New ClassProveedores
+        With p.entidad
+            .Nif = "B35999888" : .NombreRazon = "PINTURAS DEL ATLANTICO SL" : .Activo = True
+            .FechaAlta = Today : .FechaModificacion = Today
+        End With
+        Assert.True(p.InsertarProveedor())
+
+        Dim leido As New ClassProveedores
+        leido.entidad.Id = p.entidad.Id
+        Assert.True(leido.ObtenerProveedor())
+        Assert.Equal("PINTURAS DEL ATLANTICO SL", leido.entidad.NombreRazon)
+        ' Its own NIF is no duplicate; the same NIF on a new supplier is.
+        Assert.False(leido.ComprobarExistenciaProveedor())
+        Dim otro As New ClassProveedores
+        otro.entidad.Nif = "B35999888"
+        Assert.True(otro.ComprobarExistenciaProveedor())
+
+        leido.entidad.Activo = False
+        Assert.True(leido.ActualizarProveedor())
+        Dim bajas As DataTable = New ClassProveedores().ObtenerBajas()
+        Assert.Equal(1, bajas.Rows.Count)
+        Assert.Equal("PINTURAS DEL ATLANTICO SL", CStr(bajas.Rows(0)("Razón")))
+    End Sub
+
+    <Fact>
+    Public Sub MovimientosDeUnArticuloEntreFechas()
+        NuevaBase()
+        Dim id As Integer = NuevoArticulo("P1", 4, 0)
+        Ejecutar("INSERT INTO D_FACTURAS (Id, NumDocumento, Fecha) VALUES (1, 'F26000001', '2026-03-02 00:00:00')")
+        Ejecutar("INSERT INTO D_FACTURAS (Id, NumDocumento, Fecha) VALUES (2, 'F26000002', '2026-05-01 00:00:00')")
+        Ejecutar("INSERT INTO D_COMPRAS (Id, NumDocumento, Fecha) VALUES (1, 'C26000001', '2026-03-01 00:00:00')")
+        Ejecutar("INSERT INTO D_FACTURAS_LINEAS (IdDocumento, IdArticulo, Cantidad) VALUES (1, " & id & ", 2)")
+        Ejecutar("INSERT INTO D_FACTURAS_LINEAS (IdDocumento, IdArticulo, Cantidad) VALUES (2, " & id & ", 5)")
+        Ejecutar("INSERT INTO D_COMPRAS_LINEAS (IdDocumento, IdArticulo, Cantidad) VALUES (1, " & id & ", 10)")
+
+        Dim almacen As New ClassAlmacen
+        Assert.True(almacen.ObtenerMovimientosVentas(#3/1/2026#, #3/31/2026#, id))
+        Assert.True(almacen.ObtenerMovimientosCompras(#3/1/2026#, #3/31/2026#, id))
+        Dim ventas As DataTable = almacen.dsBD.Tables("MOVIMIENTOS_ARTICULOS_VENTAS")
+        Assert.Equal("F26000001", CStr(ventas.Rows.Cast(Of DataRow).Single()("Documento")))
+        Assert.Equal(10, CInt(almacen.dsBD.Tables("MOVIMIENTOS_ARTICULOS_COMPRAS").Rows(0)("Cantidad")))
+        ' FormAlmacenMovimientos merges both tables by position.
+        Assert.Equal({"IdDocumento", "Fecha", "Documento", "Cantidad", "IdArticulo"}, ventas.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub BajoMinimoYBajasSegunControlDeStockYObsoleto()
+        NuevaBase()
+        Dim bajo As Integer = NuevoArticulo("P1", 4, 2, 5)
+        NuevoArticulo("T6", 1, 50, 10)
+        Dim obsoleto As Integer = NuevoArticulo("B30", 1, 0, 5)
+        Ejecutar("UPDATE ALMACEN SET Obsoleto=True WHERE Id=" & obsoleto)
+        Dim sinControl As Integer = NuevoArticulo("S1", 1, 0, 5)
+        Ejecutar("UPDATE ALMACEN SET ControlStock=False WHERE Id=" & sinControl)
+
+        Dim almacen As New ClassAlmacen
+        Assert.Equal({bajo}, almacen.ObtenerArticulosBajoMinimo().Rows.Cast(Of DataRow).Select(Function(r) CInt(r("Id"))).ToArray())
+        Assert.Equal({obsoleto}, almacen.ObtenerArticulosBaja().Rows.Cast(Of DataRow).Select(Function(r) CInt(r("Id"))).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub AlmacenesNuevoYBorradoSeGrabanYUnoSinNombreNo()
+        Base()
+        Assert.True(CargaAlmacenes())
+        Dim f As New FormAlmacenes
+        f.Show()
+        DScomun.Tables("ALMACENES").Rows.Add(Nothing, "TIENDA")
+        Respuesta = DialogResult.Yes
+        f.Close()
+        Assert.Equal("TIENDA", Escalar("SELECT Descripcion FROM ALMACENES WHERE Id=2"))
+
+        ' Deleted in the grid, then saved on closing.
+        f = New FormAlmacenes
+        f.Show()
+        DScomun.Tables("ALMACENES").Rows.Find(2).Delete()
+        f.Close()
+        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM ALMACENES WHERE Id=2")))
+
+        ' A warehouse without a name is refused by the database: nothing is saved.
+        f = New FormAlmacenes
+        f.Show()
+        DScomun.Tables("ALMACENES").Rows.Add(Nothing, Nothing)
+        f.Close()
+        Assert.Equal(1L, CLng(Escalar("SELECT COUNT(*) FROM ALMACENES")))
+    End Sub
+
 End Class
