@@ -496,12 +496,12 @@ Partial Class FormAlmacenFicha
         Me.DgvBarras.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DgvBarras.Location = New System.Drawing.Point(10, 368)
         Me.DgvBarras.Name = "DgvBarras"
-        Me.DgvBarras.Size = New System.Drawing.Size(280, 150)
+        Me.DgvBarras.Size = New System.Drawing.Size(280, 120)
         Me.DgvBarras.TabIndex = 50
         '
         'ButtonBarraNuevo
         '
-        Me.ButtonBarraNuevo.Location = New System.Drawing.Point(10, 522)
+        Me.ButtonBarraNuevo.Location = New System.Drawing.Point(10, 492)
         Me.ButtonBarraNuevo.Name = "ButtonBarraNuevo"
         Me.ButtonBarraNuevo.Size = New System.Drawing.Size(90, 23)
         Me.ButtonBarraNuevo.TabIndex = 51
@@ -510,7 +510,7 @@ Partial Class FormAlmacenFicha
         '
         'ButtonBarraBorrar
         '
-        Me.ButtonBarraBorrar.Location = New System.Drawing.Point(105, 522)
+        Me.ButtonBarraBorrar.Location = New System.Drawing.Point(105, 492)
         Me.ButtonBarraBorrar.Name = "ButtonBarraBorrar"
         Me.ButtonBarraBorrar.Size = New System.Drawing.Size(90, 23)
         Me.ButtonBarraBorrar.TabIndex = 52
@@ -534,12 +534,12 @@ Partial Class FormAlmacenFicha
         Me.DgvReferencias.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DgvReferencias.Location = New System.Drawing.Point(300, 368)
         Me.DgvReferencias.Name = "DgvReferencias"
-        Me.DgvReferencias.Size = New System.Drawing.Size(280, 150)
+        Me.DgvReferencias.Size = New System.Drawing.Size(280, 120)
         Me.DgvReferencias.TabIndex = 54
         '
         'ButtonReferenciaNuevo
         '
-        Me.ButtonReferenciaNuevo.Location = New System.Drawing.Point(300, 522)
+        Me.ButtonReferenciaNuevo.Location = New System.Drawing.Point(300, 492)
         Me.ButtonReferenciaNuevo.Name = "ButtonReferenciaNuevo"
         Me.ButtonReferenciaNuevo.Size = New System.Drawing.Size(90, 23)
         Me.ButtonReferenciaNuevo.TabIndex = 55
@@ -548,7 +548,7 @@ Partial Class FormAlmacenFicha
         '
         'ButtonReferenciaBorrar
         '
-        Me.ButtonReferenciaBorrar.Location = New System.Drawing.Point(395, 522)
+        Me.ButtonReferenciaBorrar.Location = New System.Drawing.Point(395, 492)
         Me.ButtonReferenciaBorrar.Name = "ButtonReferenciaBorrar"
         Me.ButtonReferenciaBorrar.Size = New System.Drawing.Size(90, 23)
         Me.ButtonReferenciaBorrar.TabIndex = 56
@@ -572,12 +572,12 @@ Partial Class FormAlmacenFicha
         Me.DgvCompuesto.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DgvCompuesto.Location = New System.Drawing.Point(590, 368)
         Me.DgvCompuesto.Name = "DgvCompuesto"
-        Me.DgvCompuesto.Size = New System.Drawing.Size(280, 150)
+        Me.DgvCompuesto.Size = New System.Drawing.Size(280, 120)
         Me.DgvCompuesto.TabIndex = 58
         '
         'ButtonCompuestoNuevo
         '
-        Me.ButtonCompuestoNuevo.Location = New System.Drawing.Point(590, 522)
+        Me.ButtonCompuestoNuevo.Location = New System.Drawing.Point(590, 492)
         Me.ButtonCompuestoNuevo.Name = "ButtonCompuestoNuevo"
         Me.ButtonCompuestoNuevo.Size = New System.Drawing.Size(90, 23)
         Me.ButtonCompuestoNuevo.TabIndex = 59
@@ -586,7 +586,7 @@ Partial Class FormAlmacenFicha
         '
         'ButtonCompuestoBorrar
         '
-        Me.ButtonCompuestoBorrar.Location = New System.Drawing.Point(685, 522)
+        Me.ButtonCompuestoBorrar.Location = New System.Drawing.Point(685, 492)
         Me.ButtonCompuestoBorrar.Name = "ButtonCompuestoBorrar"
         Me.ButtonCompuestoBorrar.Size = New System.Drawing.Size(90, 23)
         Me.ButtonCompuestoBorrar.TabIndex = 60
@@ -601,7 +601,7 @@ Partial Class FormAlmacenFicha
         Me.LabelMensajin.ForeColor = System.Drawing.Color.White
         Me.LabelMensajin.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.LabelMensajin.Visible = False
-        Me.LabelMensajin.Location = New System.Drawing.Point(0, 559)
+        Me.LabelMensajin.Location = New System.Drawing.Point(0, 525)
         Me.LabelMensajin.Name = "LabelMensajin"
         Me.LabelMensajin.Size = New System.Drawing.Size(885, 26)
         Me.LabelMensajin.TabIndex = 61
@@ -615,7 +615,7 @@ Partial Class FormAlmacenFicha
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(885, 585)
+        Me.ClientSize = New System.Drawing.Size(885, 551)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.TexId)
         Me.Controls.Add(Me.Label2)
