@@ -101,7 +101,7 @@ Public Class AlmacenCajaBonosTests
         Assert.True(caja.ObtenerDocumentosVentas())
         Assert.Equal(2, caja.dsBD.Tables("V_MOVIMIENTOS_VENTAS").Rows.Count)
         ' Como FormCerrarCaja: el saldo de cada forma de pago por su nombre.
-        Dim porForma As New Hashtable From {{"EFECTIVO", 70.0F}, {"TARJETA", 50.0F}, {"TRANSFERENCIA", 0.0F}}
+        Dim porForma As New Hashtable From {{"EFECTIVO", 70.0F}, {"TARJETA", 50.0F}}
         Assert.True(caja.CerrarCaja(150, -30, 60, porForma, 10, 20))
 
         Assert.StartsWith("CC", caja.numeroCajaTxt)
@@ -151,7 +151,12 @@ Public Class AlmacenCajaBonosTests
         UsoDeBonos = True
         Dim bonos As New ClassBonos With {.Bono = New ClassEntidadBono With {.IdCliente = 1, .Concepto = "10 SESIONES", .Importe = 50}}
         bonos.Bono.Detalle = DScomun.Tables("BONOS_DETALLE").Clone
-        bonos.Bono.Detalle.Rows.Add(Nothing, 0, 0, "", "SESIÓN", 10, 50)
+        Dim linea As DataRow = bonos.Bono.Detalle.NewRow
+        linea("IdArticulo") = 0
+        linea("Concepto") = "SESIÓN"
+        linea("Cantidad") = 10
+        linea("Importe") = 50
+        bonos.Bono.Detalle.Rows.Add(linea)
         Assert.True(bonos.GrabarBono())
         Dim factura As Integer = Sql("INSERT INTO D_FACTURAS (NumDocumento) VALUES (@p0)", "F26000001")
         bonos.Bono.IdFactura = factura
