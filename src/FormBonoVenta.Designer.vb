@@ -51,13 +51,13 @@ Partial Class FormBonoVenta
         '
         'LabelCliente
         '
-        Me.LabelCliente.AutoSize = True
         Me.LabelCliente.AutoSize = False
         Me.LabelCliente.Tag = "0"
         Me.LabelCliente.BackColor = System.Drawing.Color.White
         Me.LabelCliente.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.LabelCliente.Location = New System.Drawing.Point(12, 22)
         Me.LabelCliente.Name = "LabelCliente"
+        Me.LabelCliente.Size = New System.Drawing.Size(417, 23)
         Me.LabelCliente.TabIndex = 1
         '
         'ButtonSeleccionarCliente
@@ -79,13 +79,13 @@ Partial Class FormBonoVenta
         '
         'LabelNumBono
         '
-        Me.LabelNumBono.AutoSize = True
         Me.LabelNumBono.AutoSize = False
         Me.LabelNumBono.Tag = "0"
         Me.LabelNumBono.BackColor = System.Drawing.Color.White
         Me.LabelNumBono.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.LabelNumBono.Location = New System.Drawing.Point(551, 9)
         Me.LabelNumBono.Name = "LabelNumBono"
+        Me.LabelNumBono.Size = New System.Drawing.Size(101, 23)
         Me.LabelNumBono.TabIndex = 4
         '
         'Label3
@@ -98,13 +98,13 @@ Partial Class FormBonoVenta
         '
         'LabelFecha
         '
-        Me.LabelFecha.AutoSize = True
         Me.LabelFecha.AutoSize = False
         Me.LabelFecha.Tag = "0"
         Me.LabelFecha.BackColor = System.Drawing.Color.White
         Me.LabelFecha.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.LabelFecha.Location = New System.Drawing.Point(551, 41)
         Me.LabelFecha.Name = "LabelFecha"
+        Me.LabelFecha.Size = New System.Drawing.Size(101, 23)
         Me.LabelFecha.TabIndex = 6
         '
         'Label4
