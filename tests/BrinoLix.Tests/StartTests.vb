@@ -89,6 +89,19 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub ElCodigoDeAlquilerSinServidorNoActivaNada()
+        Arrancar()
+        Dim f As New FormModoAlquiler
+        f.Show()
+        f.TextBoxCodigo.Text = "ABC123"
+        f.ButtonAceptar.PerformClick()
+        Assert.False(f.AlquilerLicenciaOK)
+        Assert.Contains("ERROR AL EJECUTAR LA CONSULTA AL SITIO WEB LANLETEC", Mensajes)
+        Assert.Equal("", pConfiguracion.Vertical("FFA"))
+        f.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub CambiarClavePideLaActualYLaNuevaDosVeces()
         Arrancar()
         CrearAdministrador()
