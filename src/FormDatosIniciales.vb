@@ -242,7 +242,7 @@ Public Class FormDatosIniciales
                 carpetaDatosAppVinculada = carpetaLanletec & "GesMePro\"
                 carpetaLocalAppVinculada = carpetaLanletec & "GesMePro\"
                 If CargarSetupAppVinculada("SetupGesMePro.xml") AndAlso pConfiguracion.CargarVerticalAppVinculada Then
-                    tAux = pConfiguracion.VerticalGrupo("DATOS EMPRESA")
+                    tAux = pConfiguracion.VerticalGrupo("DATOS EMPRESA", True)
                     If tAux IsNot Nothing Then
                         For i = 0 To tAux.Length - 1
                             ' Only non-empty values are copied into the fields. The contact person
@@ -282,7 +282,7 @@ Public Class FormDatosIniciales
                 carpetaDatosAppVinculada = carpetaLanletec & "Odonges\"
                 carpetaLocalAppVinculada = carpetaLanletec & "Odonges\"
                 If CargarSetupAppVinculada("SetupOdonges.xml") AndAlso pConfiguracion.CargarVerticalAppVinculada Then
-                    tAux = pConfiguracion.VerticalGrupo("DATOS EMPRESA")
+                    tAux = pConfiguracion.VerticalGrupo("DATOS EMPRESA", True)
                     If tAux IsNot Nothing Then
                         For i = 0 To tAux.Length - 1
                             If Not IsDBNull(tAux(i)("VALOR1")) AndAlso Not String.IsNullOrEmpty(tAux(i)("VALOR1")) Then
@@ -320,7 +320,7 @@ Public Class FormDatosIniciales
                 carpetaDatosAppVinculada = carpetaLanletec & "GesMecanic\"
                 carpetaLocalAppVinculada = carpetaLanletec & "GesMecanic\"
                 If CargarSetupAppVinculada("SetupGesMecanic.xml") AndAlso pConfiguracion.CargarVerticalAppVinculada Then
-                    tAux = pConfiguracion.VerticalGrupo("DATOS EMPRESA")
+                    tAux = pConfiguracion.VerticalGrupo("DATOS EMPRESA", True)
                     If tAux IsNot Nothing Then
                         For i = 0 To tAux.Length - 1
                             If Not IsDBNull(tAux(i)("VALOR1")) AndAlso Not String.IsNullOrEmpty(tAux(i)("VALOR1")) Then
