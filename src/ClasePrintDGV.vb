@@ -80,10 +80,14 @@ Module ClasePrintDGV
         Dim fuenteNegrita As New Font("Arial", TamañoFuente, FontStyle.Bold)
         Dim fuenteTitulo As New Font("Arial", TamañoFuente + 4, FontStyle.Bold)
         Dim g As Graphics = e.Graphics
-        Dim anchoUtil As Single = e.PageBounds.Width - MargenIzquierdo - MargenDerecho
-        Dim limiteInferior As Single = e.PageBounds.Height - MargenInferior - fuente.GetHeight(g) * 2
+        ' Se dibuja en puntos: los márgenes y la página vienen en centésimas de pulgada (x 0,72)
+        g.PageUnit = GraphicsUnit.Point
+        Dim mIzq As Single = MargenIzquierdo * 0.72F
+        Dim anchoUtil As Single = (e.PageBounds.Width - MargenIzquierdo - MargenDerecho) * 0.72F
+        Dim altoPagina As Single = (e.PageBounds.Height - MargenInferior) * 0.72F
+        Dim limiteInferior As Single = altoPagina - fuente.GetHeight(g) * 2
         Dim altoFila As Single = fuente.GetHeight(g) + 4
-        Dim y As Single = MargenSuperior
+        Dim y As Single = MargenSuperior * 0.72F
 
         ' Anchos proporcionales a los de la rejilla, ajustados al ancho útil de la página
         Dim anchoTotal As Single = columnasListado.Sum(Function(c) CSng(c.Width))
@@ -91,17 +95,17 @@ Module ClasePrintDGV
         Dim formatoCelda As New StringFormat With {.Trimming = StringTrimming.EllipsisCharacter, .FormatFlags = StringFormatFlags.NoWrap}
         Dim formatoDerecha As New StringFormat(formatoCelda) With {.Alignment = StringAlignment.Far}
 
-        g.DrawString(tituloListado, fuenteTitulo, Brushes.Black, MargenIzquierdo, y)
+        g.DrawString(tituloListado, fuenteTitulo, Brushes.Black, mIzq, y)
         y += fuenteTitulo.GetHeight(g) + 8
 
         ' Cabecera
-        Dim x As Single = MargenIzquierdo
+        Dim x As Single = mIzq
         For Each c As DataGridViewColumn In columnasListado
             g.DrawString(c.HeaderText, fuenteNegrita, Brushes.Black, New RectangleF(x, y, c.Width * escala, altoFila), If(Derecha(c), formatoDerecha, formatoCelda))
             x += c.Width * escala
         Next
         y += altoFila
-        g.DrawLine(Pens.Black, MargenIzquierdo, y, MargenIzquierdo + anchoUtil, y)
+        g.DrawLine(Pens.Black, mIzq, y, mIzq + anchoUtil, y)
         y += 2
 
         ' Filas
@@ -109,7 +113,7 @@ Module ClasePrintDGV
             Dim fila As DataGridViewRow = dgvListado.Rows(filaActual)
             If Not fila.IsNewRow AndAlso fila.Visible Then
                 If y + altoFila > limiteInferior Then Exit While
-                x = MargenIzquierdo
+                x = mIzq
                 For Each c As DataGridViewColumn In columnasListado
                     Dim texto As String = TextoCelda(fila.Cells(c.Index).Value, c)
                     g.DrawString(texto, fuente, Brushes.Black, New RectangleF(x, y, c.Width * escala, altoFila), If(Derecha(c), formatoDerecha, formatoCelda))
@@ -124,9 +128,9 @@ Module ClasePrintDGV
         If filaActual >= dgvListado.Rows.Count AndAlso sumasListado.Count > 0 Then
             ' Sin sitio en esta página, las sumas pasan a la siguiente
             If y + altoFila * 2 <= limiteInferior Then
-                g.DrawLine(Pens.Black, MargenIzquierdo, y, MargenIzquierdo + anchoUtil, y)
+                g.DrawLine(Pens.Black, mIzq, y, mIzq + anchoUtil, y)
                 y += 2
-                x = MargenIzquierdo
+                x = mIzq
                 Dim primera As Boolean = True
                 For Each c As DataGridViewColumn In columnasListado
                     If sumasListado.ContainsKey(c.Name) Then
@@ -141,7 +145,7 @@ Module ClasePrintDGV
             End If
         End If
 
-        g.DrawString("Página " & paginaActual.ToString, fuente, Brushes.Black, MargenIzquierdo, e.PageBounds.Height - MargenInferior - fuente.GetHeight(g))
+        g.DrawString("Página " & paginaActual.ToString, fuente, Brushes.Black, mIzq, altoPagina - fuente.GetHeight(g))
         paginaActual += 1
         e.HasMorePages = filaActual < dgvListado.Rows.Count OrElse (sumasListado.Count > 0 AndAlso Not sumaImpresa)
     End Sub

@@ -544,9 +544,9 @@ Partial Class FormDPresupuesto
         '
         Me.Label1.AutoSize = True
         Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label1.Location = New System.Drawing.Point(766, 7)
+        Me.Label1.Location = New System.Drawing.Point(716, 7)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(105, 24)
+        Me.Label1.Size = New System.Drawing.Size(155, 24)
         Me.Label1.TabIndex = 0
         Me.Label1.Text = "PRESUPUESTO"
         '
