@@ -64,6 +64,7 @@ Partial Class FormCobrosPagos
         Me.LabelTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Bold)
         Me.LabelTotal.Location = New System.Drawing.Point(310, 9)
         Me.LabelTotal.Name = "LabelTotal"
+        Me.LabelTotal.Tag = "0"
         Me.LabelTotal.Size = New System.Drawing.Size(110, 26)
         Me.LabelTotal.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
@@ -81,6 +82,7 @@ Partial Class FormCobrosPagos
         Me.LabelPendiente.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Bold)
         Me.LabelPendiente.Location = New System.Drawing.Point(518, 9)
         Me.LabelPendiente.Name = "LabelPendiente"
+        Me.LabelPendiente.Tag = "0"
         Me.LabelPendiente.Size = New System.Drawing.Size(110, 26)
         Me.LabelPendiente.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
@@ -195,6 +197,7 @@ Partial Class FormCobrosPagos
         Me.LabelMensajin.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
         Me.LabelMensajin.ForeColor = System.Drawing.Color.White
         Me.LabelMensajin.Name = "LabelMensajin"
+        Me.LabelMensajin.Tag = "0"
         Me.LabelMensajin.Size = New System.Drawing.Size(640, 26)
         Me.LabelMensajin.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.LabelMensajin.Visible = False

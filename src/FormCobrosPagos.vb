@@ -49,7 +49,8 @@ Public Class FormCobrosPagos
     Private Sub FormCobrosPagos_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.BackColor = My.Settings.ColorFormPrincipal
         For Each ctrl As Control In Controls
-            If TypeOf ctrl Is Label AndAlso ctrl IsNot LabelMensajin Then ctrl.ForeColor = My.Settings.ColorLabelPrincipal
+            ' Labels tagged "0" (the amounts and the message bar) keep their own colour.
+            If TypeOf ctrl Is Label AndAlso CStr(ctrl.Tag) <> "0" Then ctrl.ForeColor = My.Settings.ColorLabelPrincipal
         Next
         If vieneDesde = "C" Then
             signo = -1

@@ -863,6 +863,7 @@ Public Class FormDCompra
                     ' The database update then stores the accumulated quantity, not just the units
                     ' added now.
                     cLinea.Cantidad = nuevaCantidad 'Para que en la base de datos el registro tenga la cantidad correcta
+                    cLinea.Importe = nuevoImporte
 
 
                 Else 'La linea no esta presente
