@@ -134,7 +134,7 @@ Public Class FormCobrosPagos
                 .Add("@pNotas", TextBoxNotas.Text)
             End With
             If cDatos.EjecutarComandoConTrasaccion(False, False, True, False, False, "") > 0 Then
-                operacion = ActualizarPendienteDocumento(nuevoPendiente)
+                operacion = ActualizarPendienteDocumento(nuevoPendiente) AndAlso AnotarAnticipo(importe)
             End If
             If Not cDatos.CerrarConexion(True, operacion) Then operacion = False
         End If
@@ -176,7 +176,7 @@ Public Class FormCobrosPagos
             cDatos.listaParametros = New Dictionary(Of String, Object)
             cDatos.listaParametros.Add("@pId", idMovimiento)
             If cDatos.EjecutarComandoConTrasaccion(False, False, True, False, False, "") > 0 Then
-                operacion = ActualizarPendienteDocumento(nuevoPendiente)
+                operacion = ActualizarPendienteDocumento(nuevoPendiente) AndAlso AnotarAnticipo(-CSng(fila.Cells("Importe").Value))
             End If
             If Not cDatos.CerrarConexion(True, operacion) Then operacion = False
         End If
@@ -202,6 +202,23 @@ Public Class FormCobrosPagos
         cDatos.listaParametros = New Dictionary(Of String, Object)
         cDatos.listaParametros.Add("@pPendiente", nuevoPendiente)
         cDatos.listaParametros.Add("@pId", idDocumento)
+        Return cDatos.EjecutarComandoConTrasaccion(False, False, True, False, False, "") > 0
+    End Function
+
+    ''' <summary>
+    ''' What is collected on an advance (esAnticipo) goes to the customer's advance account as Debe,
+    ''' tied to the advance document; a removed collection is booked back with the opposite sign.
+    ''' Runs inside the open transaction; other documents book nothing here.
+    ''' </summary>
+    Private Function AnotarAnticipo(importe As Single) As Boolean
+        If Not esAnticipo OrElse titularId = 0 Then Return True
+        cDatos.comandoSql = "INSERT INTO ANTICIPOS_CLIENTES (Fecha,ClienteId,Debe,Haber,DocumentoId,LineaId,TPVId) VALUES (@pFecha,@pClienteId,@pDebe,@pHaber,@pDocumentoId,@pLineaId,@pTPVId)"
+        cDatos.listaParametros = New Dictionary(Of String, Object) From
+            {{"@pFecha", CDate(Now.ToShortDateString)}, {"@pClienteId", titularId}, {"@pDebe", importe}, {"@pHaber", 0},
+             {"@pDocumentoId", idDocumento}, {"@pLineaId", 0}, {"@pTPVId", puestoIdTPV}}
+        If cDatos.EjecutarComandoConTrasaccion(False, False, True, False, False, "") < 1 Then Return False
+        cDatos.comandoSql = "UPDATE CLIENTES SET AnticipoDebe=AnticipoDebe+@pImporte WHERE Id=@pId"
+        cDatos.listaParametros = New Dictionary(Of String, Object) From {{"@pImporte", importe}, {"@pId", titularId}}
         Return cDatos.EjecutarComandoConTrasaccion(False, False, True, False, False, "") > 0
     End Function
 
