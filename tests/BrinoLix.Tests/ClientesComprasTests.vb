@@ -121,6 +121,28 @@ Public Class ClientesComprasTests
     End Sub
 
     <Fact>
+    Public Sub CobroDeAnticipoVaALaCuentaDeAnticiposDelCliente()
+        NuevaBase()
+        Dim idCliente As Integer = NuevoCliente("CON ANTICIPO", "").entidad.Id
+        Dim bd As New ClassBD
+        bd.comandoSql = "INSERT INTO D_FACTURAS (IdCliente, Total, Pendiente, EsAnticipo) VALUES (@p1, 100, 100, True)"
+        bd.listaParametros = New Dictionary(Of String, Object) From {{"@p1", idCliente}}
+        Dim idFactura As Integer = bd.EjecutarComando(True)
+        dicFormas = New Dictionary(Of Integer, String) From {{1, "EFECTIVO"}}
+        Dim f As New FormCobrosPagos With {.total = 100, .pendiente = 100, .idDocumento = idFactura, .idUsuario = 1, .titularId = idCliente, .esAnticipo = True}
+        f.Show()
+        f.ButtonAnotar.PerformClick()
+        Assert.Equal(0.0F, f.pendiente)
+        Assert.Equal(100.0, CDbl(Escalar("SELECT AnticipoDebe FROM CLIENTES WHERE Id=" & idCliente)), 2)
+        Assert.Equal(100.0, CDbl(Escalar("SELECT Debe FROM ANTICIPOS_CLIENTES WHERE DocumentoId=" & idFactura)), 2)
+        Respuesta = DialogResult.Yes
+        f.ButtonBorrar.PerformClick()
+        Assert.Equal(100.0F, f.pendiente)
+        Assert.Equal(0.0, CDbl(Escalar("SELECT AnticipoDebe FROM CLIENTES WHERE Id=" & idCliente)), 2)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub BorrarCompraDevuelveElStock()
         Dim compra As ClassCompra = GrabarCompra()
         Dim borrar As New ClassCompra
