@@ -344,6 +344,15 @@ CREATE TABLE D_IMPUESTOS_COMPRAS (
     Importe SINGLE NOT NULL DEFAULT 0
 );
 
+-- Tax bases per invoice (ClassFactura), like D_IMPUESTOS_COMPRAS.
+CREATE TABLE D_IMPUESTOS_FACTURAS (
+    Id INTEGER PRIMARY KEY AUTOINCREMENT,
+    IdDocumento INTEGER NOT NULL,
+    Base SINGLE NOT NULL DEFAULT 0,
+    Porcentaje SINGLE NOT NULL DEFAULT 0,
+    Importe SINGLE NOT NULL DEFAULT 0
+);
+
 -- ---------------------------------------------------------------------------------------------
 -- Payments, cash closings, advances, gift cards, bonuses
 -- ---------------------------------------------------------------------------------------------
@@ -377,8 +386,7 @@ CREATE TABLE CIERRES (
     TotalCaja SINGLE NOT NULL DEFAULT 0,
     Verificado BIT NOT NULL DEFAULT 0,
     EFECTIVO SINGLE NOT NULL DEFAULT 0,
-    TARJETA SINGLE NOT NULL DEFAULT 0,
-    TRANSFERENCIA SINGLE NOT NULL DEFAULT 0
+    TARJETA SINGLE NOT NULL DEFAULT 0
 );
 
 CREATE TABLE ANTICIPOS_CLIENTES (
@@ -418,7 +426,6 @@ CREATE TABLE BONOS_DETALLE (
     Id INTEGER PRIMARY KEY AUTOINCREMENT,
     IdBono INTEGER NOT NULL,
     IdArticulo INTEGER NOT NULL DEFAULT 0,
-    Codigo TEXT NOT NULL DEFAULT '',
     Concepto TEXT NOT NULL DEFAULT '',
     Cantidad SINGLE NOT NULL DEFAULT 0,
     Importe SINGLE NOT NULL DEFAULT 0
@@ -646,6 +653,13 @@ SELECT T.Id, T.NumTarjeta, T.IdCliente, T.IdFactura, T.Alta, T.Vencimiento, C.No
        T.Beneficiario, T.Importe, T.Saldo
 FROM TARJETAS_REGALO AS T LEFT JOIN CLIENTES AS C ON C.Id=T.IdCliente;
 
+-- Bonos con las unidades que quedan por consumir (líneas de factura con ContraIdBonoDetalle).
+CREATE VIEW V_BONOS AS
+SELECT B.Id, B.NumBono, B.Fecha, B.IdCliente, C.NombreRazon AS Cliente, B.Concepto, B.Importe, B.IdFactura,
+       (SELECT IFNULL(SUM(D.Cantidad),0) FROM BONOS_DETALLE AS D WHERE D.IdBono=B.Id)
+       - (SELECT IFNULL(SUM(L.Cantidad),0) FROM D_FACTURAS_LINEAS AS L INNER JOIN BONOS_DETALLE AS D ON D.Id=L.ContraIdBonoDetalle WHERE D.IdBono=B.Id) AS Pendiente
+FROM BONOS AS B LEFT JOIN CLIENTES AS C ON C.Id=B.IdCliente;
+
 -- ---------------------------------------------------------------------------------------------
 -- Rows the first start needs. The first run itself writes the company data (DATOS EMPRESA) and
 -- the licence key (CLAVE PRIMARIA); the first computer takes a free station, the administrator
@@ -673,11 +687,10 @@ INSERT INTO OPERARIOS (Id,Nombre,Nivel) VALUES
  (15,'LIBRE',1);
 
 INSERT INTO CONTADORES (Documento) VALUES
- ('FACTURA'),('FACTURA_DOCUMENTO'),('ALBARAN'),('PRESUPUESTO'),('COMPRA'),('PEDIDO'),('FACREC'),
- ('FACRECO'),('CAJA'),('BONO'),('TARJETA_REGALO');
+ ('FACTURA'),('FACTURA_DOCUMENTO'),('ALBARAN'),('PRESUPUESTO'),('COMPRA'),('CAJA'),('BONO'),('TARJETA_REGALO');
 
 -- Payment methods: 1 is cash. Each one has its column in CIERRES.
-INSERT INTO FORMAS (Id,Forma) VALUES (1,'EFECTIVO'),(2,'TARJETA'),(3,'TRANSFERENCIA');
+INSERT INTO FORMAS (Id,Forma) VALUES (1,'EFECTIVO'),(2,'TARJETA');
 
 INSERT INTO FAMILIAS (Id,Descripcion) VALUES (1,'GENERAL');
 INSERT INTO SUBFAMILIAS (Id,IdFamilia,Descripcion) VALUES (1,1,'GENERAL');
