@@ -394,6 +394,7 @@ Partial Public Class FormMain
         Me.Cursor = Cursors.WaitCursor
 
         Dim frmNuevoProveedor As New FormProveedorFicha
+        frmNuevoProveedor.cAsociada.entidad.Id = 0
         frmNuevoProveedor.MdiParent = Me
         frmNuevoProveedor.Show()
 
