@@ -272,22 +272,29 @@ Public Class ClassFactura
                     Dim n As Integer = ObtenerNumeroDocumento(True, "FACTURA")
                     If n < 1 Then Return False
                     numero = FormatearNumeroDocumento("FACTURA", n)
-                Else
-                    Dim partes As String() = entidad.NumFactura.Split("/"c)
-                    If partes.Length = 2 AndAlso partes(1) = Format(Now, "yy") Then
-                        comandoSql = "SELECT NumerosLibres FROM CONTADORES WHERE Documento=@pDocumento"
-                        listaParametros = New Dictionary(Of String, Object) From {{"@pDocumento", "FACTURA"}}
-                        Dim resp As KeyValuePair(Of Boolean, DataRow) = ObtenerRegistroConConexion(True)
-                        If resp.Key OrElse resp.Value Is Nothing Then Return False
-                        Dim libres As New List(Of String)(CStr(resp.Value("NumerosLibres")).Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries))
-                        libres.Add(CInt(partes(0)).ToString)
-                        If ComandoConTransaccion("UPDATE CONTADORES SET NumerosLibres=@p0 WHERE Documento=@p1", String.Join(";", libres), "FACTURA") < 1 Then Return False
-                    End If
+                ElseIf Not LiberarNumeroConConexion() Then
+                    Return False
                 End If
                 Return ComandoConTransaccion("UPDATE D_FACTURAS SET NumFactura=@p0 WHERE Id=@p1", numero, entidad.Id) > 0
             End Function)
         If ok Then entidad.NumFactura = numero
         Return ok
+    End Function
+
+    ''' <summary>
+    ''' Un número de factura del año en curso que se quita o se borra queda en NumerosLibres del
+    ''' contador FACTURA, para que ObtenerNumeroDocumento lo vuelva a dar.
+    ''' </summary>
+    Private Function LiberarNumeroConConexion() As Boolean
+        Dim partes As String() = entidad.NumFactura.Split("/"c)
+        If partes.Length <> 2 OrElse partes(1) <> Format(Now, "yy") Then Return True
+        comandoSql = "SELECT NumerosLibres FROM CONTADORES WHERE Documento=@pDocumento"
+        listaParametros = New Dictionary(Of String, Object) From {{"@pDocumento", "FACTURA"}}
+        Dim resp As KeyValuePair(Of Boolean, DataRow) = ObtenerRegistroConConexion(True)
+        If resp.Key OrElse resp.Value Is Nothing Then Return False
+        Dim libres As New List(Of String)(CStr(resp.Value("NumerosLibres")).Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries))
+        libres.Add(CInt(partes(0)).ToString)
+        Return ComandoConTransaccion("UPDATE CONTADORES SET NumerosLibres=@p0 WHERE Documento=@p1", String.Join(";", libres), "FACTURA") > 0
     End Function
 
     ''' <summary>
@@ -353,15 +360,15 @@ Public Class ClassFactura
     End Function
 
     ''' <summary>
-    ''' Borra la factura: devuelve el stock de sus líneas (no el de las de albarán, cuyo albarán vuelve a
-    ''' quedar sin facturar), sus bases, sus cobros, sus apuntes de anticipo (corrigiendo el saldo del
-    ''' cliente) y el bono o la tarjeta regalo que se vendió con ella.
+    ''' Borra la factura: libera su número, devuelve el stock de sus líneas (no el de las de albarán,
+    ''' cuyo albarán vuelve a quedar sin facturar), borra sus bases, sus cobros, sus apuntes de anticipo
+    ''' (corrigiendo el saldo del cliente) y el bono o la tarjeta regalo que se vendió con ella.
     ''' </summary>
     Public Function EliminarDocumento() As Boolean
         If Not ObtenerDocumento() Then Return False
         Return EnTransaccion(
             Function()
-                If ComandoConTransaccion("DELETE * FROM D_FACTURAS WHERE Id=@p0", entidad.Id) < 1 Then Return False
+                If ComandoConTransaccion("DELETE * FROM D_FACTURAS WHERE Id=@p0", entidad.Id) < 1 OrElse Not LiberarNumeroConConexion() Then Return False
                 For Each dr As DataRow In entidad.LineasDocumento.Rows
                     If CInt(dr("IdAlbaran")) = 0 AndAlso Not MoverStock(CInt(dr("IdArticulo")), -CSng(dr("Cantidad"))) Then Return False
                 Next

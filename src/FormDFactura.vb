@@ -121,7 +121,7 @@ Public Class FormDFactura
             Dim lineasTraidas As DataTable = If(cFactura.entidad.LineasPreEstablecidas, cFactura.entidad.LineasDocumento)
             If lineasTraidas IsNot Nothing Then
                 For Each d As DataRow In lineasTraidas.Rows
-                    For Each c As String In {"IdArticulo", "Codigo", "Concepto", "Cantidad", "PC", "PVP", "Descuento", "Impuesto", "Importe", "Detalles", "IdOperario", "IdAlbaran", "LineaAlbaranPrincipal", "IdBonoDetalle", "ContraIdBonoDetalle", "IdTarjetaRegalo"}
+                    For Each c As String In {"IdArticulo", "Codigo", "Concepto", "Cantidad", "PC", "PVP", "Descuento", "Impuesto", "Importe", "Detalles"}.Concat(camposFactura)
                         CallByName(cLinea, c, CallType.Let, d(c))
                     Next
                     InsertarLineaGrid()

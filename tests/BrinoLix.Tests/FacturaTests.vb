@@ -44,7 +44,7 @@ Public Class FacturaTests
         Assert.Equal("F" & Format(Now, "yy") & "000001", f.entidad.NumDocumento)
         Assert.Equal(30.25, CDbl(Valor("SELECT Total FROM D_FACTURAS WHERE Id=" & f.entidad.Id)), 2)
         Assert.Equal(3, CInt(Valor("SELECT COUNT(*) FROM D_FACTURAS_LINEAS WHERE IdDocumento=" & f.entidad.Id)))
-        Assert.Equal(25.0, CDbl(Valor("SELECT Base FROM D_IMPUESTOS_FACTURAS WHERE IdDocumento=" & f.entidad.Id)), 2)
+        Assert.Equal(30.25, CDbl(f.ObtenerListaBasesImponibles(f.entidad.Id).Single.Subtotal), 2)
         ' La línea del albarán no mueve stock; el albarán queda facturado.
         Assert.Equal(8, CInt(Valor("SELECT Stock FROM ALMACEN WHERE Id=11")))
         Assert.Equal(9, CInt(Valor("SELECT Stock FROM ALMACEN WHERE Id=12")))
@@ -70,6 +70,7 @@ Public Class FacturaTests
     Public Sub BorrarFacturaDeshaceLoGrabado()
         Dim f As ClassFactura = FacturaPreparada()
         Assert.True(f.GrabarNuevoDocumento())
+        Assert.True(f.ActualizarNumeroFactura("ASIGNAR"))
         Dim borrar As New ClassFactura
         borrar.entidad.Id = f.entidad.Id
         Assert.True(borrar.EliminarDocumento())
@@ -79,6 +80,8 @@ Public Class FacturaTests
         Assert.Equal(10, CInt(Valor("SELECT Stock FROM ALMACEN WHERE Id=11")))
         Assert.Equal(10, CInt(Valor("SELECT Stock FROM ALMACEN WHERE Id=12")))
         Assert.Equal(0, CInt(Valor("SELECT IdFactura FROM D_ALBARANES WHERE Id=1")))
+        ' Su número de factura vuelve al contador.
+        Assert.Equal("1", CStr(Valor("SELECT NumerosLibres FROM CONTADORES WHERE Documento='FACTURA'")))
     End Sub
 
     <Fact>
