@@ -57,7 +57,14 @@ Public Class ClassBD
             da.SelectCommand = cmd
             da.Fill(dt)
         End Using
-        If clavePrimaria AndAlso dt.Columns.Count > 0 Then dt.PrimaryKey = New DataColumn() {dt.Columns(0)}
+        If clavePrimaria AndAlso dt.Columns.Count > 0 Then
+            dt.PrimaryKey = New DataColumn() {dt.Columns(0)}
+            ' Como el autonumérico de Access: una fila nueva de la rejilla toma el Id siguiente.
+            If dt.Columns(0).DataType Is GetType(Long) OrElse dt.Columns(0).DataType Is GetType(Integer) Then
+                dt.Columns(0).AutoIncrementSeed = If(dt.Rows.Count = 0, 1, CLng(dt.Compute("MAX(" & dt.Columns(0).ColumnName & ")", "")) + 1)
+                dt.Columns(0).AutoIncrement = True
+            End If
+        End If
         Return dt
     End Function
 

@@ -44,6 +44,11 @@ Public Class AlmacenCajaBonosTests
         leido.entidad.Codigo = "A1"
         Assert.True(leido.ObtenerArticulo(True))
         Assert.Equal(12.5F, leido.entidad.PVP1)
+        ' Un código de barras añadido desde la ficha encuentra el artículo.
+        Assert.True(ficha.InsertarBarra("8412345678905"))
+        Dim porBarra As New ClassAlmacen
+        Assert.True(porBarra.ObtenerArticuloPorBarra("8412345678905"))
+        Assert.Equal("A1", porBarra.entidad.Codigo)
         ' Bajo mínimos (stock 2 < 5) hasta que se da de baja.
         Assert.Equal(1, leido.ObtenerArticulosBajoMinimo().Rows.Count)
         leido.entidad.Obsoleto = True
