@@ -116,7 +116,8 @@ Public Class FormAlmacenFicha
         Dim ruta As String = carpetaFotosArticulos & cAlmacen.entidad.Imagen
         PictureBoxFoto.Image = Nothing
         If cAlmacen.entidad.Imagen <> "" AndAlso IO.File.Exists(ruta) Then
-            Using img As Image = Image.FromFile(ruta)
+            ' Por un FileStream: la ruta lleva "\" y así se abre también fuera de Windows.
+            Using fs As New IO.FileStream(ruta, IO.FileMode.Open, IO.FileAccess.Read), img As Image = Image.FromStream(fs)
                 PictureBoxFoto.Image = New Bitmap(img)
             End Using
         End If
