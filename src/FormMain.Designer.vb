@@ -367,7 +367,7 @@ Partial Class FormMain
         '
         'TstbNumDoc
         '
-        Me.TstbNumDoc.AutoSize = False
+        Me.TstbNumDoc.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         Me.TstbNumDoc.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.TstbNumDoc.Name = "TstbNumDoc"
         Me.TstbNumDoc.Size = New System.Drawing.Size(100, 25)
