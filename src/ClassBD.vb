@@ -58,11 +58,12 @@ Public Class ClassBD
             da.Fill(dt)
         End Using
         If clavePrimaria AndAlso dt.Columns.Count > 0 Then
-            ' The key is the AutoNumber: a row added in a grid takes a provisional negative Id until it is saved.
-            dt.Columns(0).AutoIncrement = True
-            dt.Columns(0).AutoIncrementSeed = -1
-            dt.Columns(0).AutoIncrementStep = -1
             dt.PrimaryKey = New DataColumn() {dt.Columns(0)}
+            ' Como el autonumérico de Access: una fila nueva de la rejilla toma el Id siguiente.
+            If dt.Columns(0).DataType Is GetType(Long) OrElse dt.Columns(0).DataType Is GetType(Integer) Then
+                dt.Columns(0).AutoIncrementSeed = If(dt.Rows.Count = 0, 1, CLng(dt.Compute("MAX(" & dt.Columns(0).ColumnName & ")", "")) + 1)
+                dt.Columns(0).AutoIncrement = True
+            End If
         End If
         Return dt
     End Function
