@@ -875,6 +875,7 @@ Public Class FormDAlbaran
                     ' cLinea carries the merged total so that ActualizarLinea writes the full
                     ' quantity, not just the added part.
                     cLinea.Cantidad = nuevaCant
+                    cLinea.Importe = nuevoImporte
                 Else
                     nuevaCant = cLinea.Cantidad
                     nuevoImporte = cLinea.Importe

@@ -256,4 +256,30 @@ Public Class DocumentosAlmacenTests
         Assert.Equal(1L, CLng(Escalar("SELECT COUNT(*) FROM ALMACENES")))
     End Sub
 
+    <Fact>
+    Public Sub ArticuloRepetidoEnUnAlbaranGrabadoSeSumaALaLineaConSuImporte()
+        NuevaBase()
+        Dim idArticulo As Integer = NuevoArticulo("T6", 1, 10)
+        Ejecutar("UPDATE ALMACEN SET PVP1=2 WHERE Id=" & idArticulo)
+        Dim albaran As ClassAlbaran = AlbaranGrabado(idArticulo)
+        dicUsuariosAcceso = New Dictionary(Of Integer, String) From {{1, "ADMIN"}}
+        lisImpuestos = New List(Of Single)
+        gAgruparElementosDocumento = True
+        DemoFinalizada = False      ' within the trial, as Proteccion leaves it
+
+        Dim f As New FormDAlbaran
+        f.cAlbaran.entidad.Id = albaran.entidad.Id
+        f.Show()
+        Application.DoEvents()
+        ' The code typed in CÓDIGO and Enter, then Aceptar: one more of the same article.
+        GetType(FormDAlbaran).GetMethod("ObtenerArticuloPorCodigo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {"T6"})
+        f.ButtonLineaAceptar.PerformClick()
+        Assert.Equal(1L, CLng(Escalar("SELECT COUNT(*) FROM D_ALBARANES_LINEAS")))
+        Assert.Equal(4.0, CDbl(Escalar("SELECT Cantidad FROM D_ALBARANES_LINEAS")))
+        Assert.Equal(8.0, CDbl(Escalar("SELECT Importe FROM D_ALBARANES_LINEAS")))
+        Assert.Equal(8.0, CDbl(Escalar("SELECT Total FROM D_ALBARANES")))
+        Assert.Equal(6.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        f.Close()
+    End Sub
+
 End Class
