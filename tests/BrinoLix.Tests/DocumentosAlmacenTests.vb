@@ -282,4 +282,50 @@ Public Class DocumentosAlmacenTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub ConsultaDePresupuestosBorraUnoYLaDeFacturasSumaLoPendiente()
+        NuevaBase()
+        Dim hoy As String = Today.ToString("yyyy-MM-dd") & " 00:00:00"
+        Ejecutar("INSERT INTO D_PRESUPUESTOS (NumDocumento, Fecha, IdCliente, Cliente, Total) VALUES ('P26000001', '" & hoy & "', 1, 'CONTADO', 80)")
+        Ejecutar("INSERT INTO D_PRESUPUESTOS_LINEAS (IdDocumento, Concepto, Cantidad, Importe) VALUES (1, 'PINTAR', 1, 80)")
+        Ejecutar("INSERT INTO D_FACTURAS (NumDocumento, Fecha, IdCliente, Cliente, Total, Pendiente) VALUES ('F1', '" & hoy & "', 1, 'CONTADO', 100, 40)")
+        Ejecutar("INSERT INTO D_FACTURAS (NumDocumento, Fecha, IdCliente, Cliente, Total, Pendiente) VALUES ('F2', '2020-01-01 00:00:00', 1, 'CONTADO', 50, 50)")
+
+        Dim f As New FormConsultaDocumentos With {.TipoDocumento = "P"}
+        f.Show()
+        Assert.Equal(80.0F.ToString("c"), f.LabelTotalImporte.Text)
+        Respuesta = DialogResult.Yes
+        f.ButtonBorrar.PerformClick()
+        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM D_PRESUPUESTOS")) + CLng(Escalar("SELECT COUNT(*) FROM D_PRESUPUESTOS_LINEAS")))
+        Assert.Equal(0, f.DgvDocumentos.Rows.Count)
+        f.Close()
+
+        ' Invoices of today only: the one of 2020 is outside the dates.
+        Dim facturas As New FormConsultaDocumentos With {.TipoDocumento = "F"}
+        facturas.Show()
+        Assert.Equal(1, facturas.DgvDocumentos.Rows.Count)
+        Assert.Equal(100.0F.ToString("c"), facturas.LabelTotalImporte.Text)
+        Assert.Equal(40.0F.ToString("c"), facturas.LabelTotalPendiente.Text)
+        facturas.Close()
+    End Sub
+
+    <Fact>
+    Public Sub FacturacionDeAlbaranesListaLosDelClienteSinFacturar()
+        Base()
+        Dim idArticulo As Integer = NuevoArticulo("T6", 1, 10)
+        Dim facturado As ClassAlbaran = AlbaranGrabado(idArticulo)
+        Dim pendiente As ClassAlbaran = AlbaranGrabado(idArticulo)
+        Ejecutar("UPDATE D_ALBARANES SET IdFactura=7 WHERE Id=" & facturado.entidad.Id)
+
+        Dim f As New FormFacturacionAlbaranes
+        f.Show()
+        f.RecargarDatos()
+        Assert.Equal(0, f.Dgv.Rows.Count)      ' no customer chosen yet
+        GetType(FormFacturacionAlbaranes).GetField("localTitularId", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, 1)
+        f.RecargarDatos()
+        Assert.Equal(1, f.Dgv.Rows.Count)
+        Assert.Equal(pendiente.entidad.NumDocumento, CStr(f.Dgv.Rows(0).Cells("NumDocumento").Value))
+        f.Close()
+    End Sub
+
 End Class
