@@ -328,4 +328,54 @@ Public Class DocumentosAlmacenTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub ProveedoresSeBuscanPorNombreOTelefonoYSoloActivos()
+        NuevaBase()
+        Ejecutar("INSERT INTO PROVEEDORES (Nif, NombreRazon, Telefono, Activo) VALUES ('B1', 'PINTURAS DEL ATLANTICO SL', '928111222', True)")
+        Ejecutar("INSERT INTO PROVEEDORES (Nif, NombreRazon, Telefono, Activo) VALUES ('B2', 'PINTURAS VIEJAS SA', '928333444', False)")
+        Ejecutar("INSERT INTO PROVEEDORES (Nif, NombreRazon, Telefono, Activo) VALUES ('B3', 'TORNILLOS NORTE SL', '928555666', True)")
+        Dim f As New FormProveedores
+        f.Show()
+        Assert.Equal(2, f.Dgv.Rows.Count)
+
+        f.ComboBoxFiltro.SelectedItem = "Nombre"
+        f.RadioButtonContenga.Checked = True
+        f.TextBoxCadenaBuscar.Text = "ATLANT"
+        f.ButtonBuscar.PerformClick()
+        Assert.Equal("B1", CStr(f.Dgv.Rows.Cast(Of DataGridViewRow).Single().Cells("Nif").Value))
+
+        f.ComboBoxFiltro.SelectedItem = "Teléfono"
+        f.TextBoxCadenaBuscar.Text = "928555"
+        f.ButtonBuscar.PerformClick()
+        Assert.Equal("B3", CStr(f.Dgv.Rows.Cast(Of DataGridViewRow).Single().Cells("Nif").Value))
+
+        f.TextBoxCadenaBuscar.Text = "92"
+        f.ButtonBuscar.PerformClick()
+        Assert.Equal("MÍNIMO 3 CARACTERES A BUSCAR", f.LabelMensajin.Text)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ArticulosSeBuscanPorDescripcionEId()
+        Base()
+        Assert.True(CargaFamilias() And CargaSubfamilias() And CargaAlmacenes())
+        NuevoArticulo("T6", 3, 50)
+        Dim esmalte As Integer = NuevoArticulo("P1", 4, 8)
+        Ejecutar("UPDATE ALMACEN SET Descripcion='ESMALTE BLANCO 750ML' WHERE Id=" & esmalte)
+        Dim f As New FormAlmacen
+        f.Show()
+        Assert.Equal(2, f.Dgv.Rows.Count)
+
+        f.RadioButtonContenga.Checked = True
+        f.TextBoxCadenaBuscar.Text = "BLANCO"
+        f.ButtonBuscar.PerformClick()
+        Assert.Equal(esmalte, CInt(f.Dgv.Rows.Cast(Of DataGridViewRow).Single().Cells("Id").Value))
+
+        f.ComboBoxFiltro.SelectedItem = "ID"
+        f.TextBoxCadenaBuscar.Text = "X"
+        f.ButtonBuscar.PerformClick()
+        Assert.Equal("SE ESPERA UN NÚMERO", f.LabelMensajin.Text)
+        f.Close()
+    End Sub
+
 End Class
