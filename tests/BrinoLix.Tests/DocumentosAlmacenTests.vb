@@ -12,6 +12,31 @@ Public Class DocumentosAlmacenTests
         GetType(ModuleMain).GetField("cDatos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, New ClassBD)
     End Sub
 
+    Private Sub Ejecutar(sql As String)
+        Dim bd As New ClassBD With {.comandoSql = sql}
+        Assert.True(bd.EjecutarComando() > 0)
+    End Sub
+
+    ''' <summary>An article in warehouse 1 with stock control; a whole cost is stored as a whole number, as typed.</summary>
+    Private Function NuevoArticulo(codigo As String, pc As Object, stock As Single, Optional minimo As Single = 0, Optional igicCompra As Single = 0) As Integer
+        Dim bd As New ClassBD With {.comandoSql = "INSERT INTO ALMACEN (Codigo, IdAlmacen, Descripcion, Stock, StockMinimo, IdFamilia, IdSubFamilia, PC, IgicCompra, ControlStock, Tipo) VALUES (@p1, 1, @p2, @p3, @p4, 1, 1, @p5, @p6, True, 0)",
+                                    .listaParametros = New Dictionary(Of String, Object) From {{"@p1", codigo}, {"@p2", "ARTICULO " & codigo}, {"@p3", stock}, {"@p4", minimo}, {"@p5", pc}, {"@p6", igicCompra}}}
+        Return bd.EjecutarComando(True)
+    End Function
+
+    ''' <summary>A saved delivery note of 3 of an article with stock 10, as FormDAlbaran leaves it.</summary>
+    Private Function AlbaranGrabado(idArticulo As Integer) As ClassAlbaran
+        Dim bd As New ClassBD With {.comandoSql = "SELECT * FROM D_ALBARANES_LINEAS WHERE Id=0"}
+        Dim albaran As New ClassAlbaran
+        albaran.entidad.IdCliente = 1
+        albaran.entidad.Fecha = Today
+        albaran.entidad.LineasDocumento = bd.EjecutarConsulta()
+        albaran.entidad.LineasDocumento.Rows.Add(Nothing, 0, idArticulo, "T6", "TORNILLO", 3, 1, 2, 0, 0, 6, "")
+        albaran.entidad.Total = 6
+        Assert.True(albaran.GrabarNuevoDocumento())
+        Return albaran
+    End Function
+
     <Fact>
     Public Sub FamiliaNuevaSeGrabaAlCerrarFormFamilias()
         Base()
@@ -28,12 +53,6 @@ Public Class DocumentosAlmacenTests
         Assert.Equal("TORNILLERIA", Escalar("SELECT Descripcion FROM FAMILIAS WHERE Id=2"))
         Assert.Equal("TORNILLERIA", dicFamilias(2))
     End Sub
-
-    Private Function NuevoArticulo(codigo As String, pc As Object, stock As Single, Optional minimo As Single = 0, Optional igicCompra As Single = 0) As Integer
-        Dim bd As New ClassBD With {.comandoSql = "INSERT INTO ALMACEN (Codigo, IdAlmacen, Descripcion, Stock, StockMinimo, IdFamilia, IdSubFamilia, PC, IgicCompra, ControlStock, Tipo) VALUES (@p1, 1, @p2, @p3, @p4, 1, 1, @p5, @p6, True, 0)",
-                                    .listaParametros = New Dictionary(Of String, Object) From {{"@p1", codigo}, {"@p2", "ARTICULO " & codigo}, {"@p3", stock}, {"@p4", minimo}, {"@p5", pc}, {"@p6", igicCompra}}}
-        Return bd.EjecutarComando(True)
-    End Function
 
     <Fact>
     Public Sub ActualizarPreciosPoneElPvp1SobreElCoste()
@@ -60,24 +79,6 @@ Public Class DocumentosAlmacenTests
         Assert.Equal(12.7, CDbl(Escalar("SELECT PVP1 FROM ALMACEN WHERE Id=" & conImpuesto)), 3)
         f.Close()
     End Sub
-
-    Private Sub Ejecutar(sql As String)
-        Dim bd As New ClassBD With {.comandoSql = sql}
-        Assert.True(bd.EjecutarComando() > 0)
-    End Sub
-
-    ''' <summary>A saved delivery note of 3 of an article with stock 10, as FormDAlbaran leaves it.</summary>
-    Private Function AlbaranGrabado(idArticulo As Integer) As ClassAlbaran
-        Dim bd As New ClassBD With {.comandoSql = "SELECT * FROM D_ALBARANES_LINEAS WHERE Id=0"}
-        Dim albaran As New ClassAlbaran
-        albaran.entidad.IdCliente = 1
-        albaran.entidad.Fecha = Today
-        albaran.entidad.LineasDocumento = bd.EjecutarConsulta()
-        albaran.entidad.LineasDocumento.Rows.Add(Nothing, 0, idArticulo, "T6", "TORNILLO", 3, 1, 2, 0, 0, 6, "")
-        albaran.entidad.Total = 6
-        Assert.True(albaran.GrabarNuevoDocumento())
-        Return albaran
-    End Function
 
     <Fact>
     Public Sub AlbaranModificadoYBorradoDevuelveElStock()
