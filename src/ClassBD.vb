@@ -55,6 +55,8 @@ Public Class ClassBD
         Dim dt As New DataTable(If(String.IsNullOrEmpty(nombreTabla), "TABLA", nombreTabla))
         Using da As DbDataAdapter = Factoria.CreateDataAdapter()
             da.SelectCommand = cmd
+            ' Con clave, las columnas traen también su clave y su autonumérico (filas nuevas de las rejillas).
+            If clavePrimaria Then da.MissingSchemaAction = MissingSchemaAction.AddWithKey
             da.Fill(dt)
         End Using
         If clavePrimaria AndAlso dt.Columns.Count > 0 Then dt.PrimaryKey = New DataColumn() {dt.Columns(0)}

@@ -73,6 +73,8 @@ Public Class FormMayor
         If CStr(ss("ESTADO")) = "OK" Then
             saldoDebeAnterior = Math.Round(CSng(ss("DEBE")), gNumDecimales)
             saldoHaberAnterior = Math.Round(CSng(ss("HABER")), gNumDecimales)
+            ' Supplier payments are negated like the rows of the period below, so both add alike.
+            If cAsociada.TipoTitular <> "CLIENTE" Then saldoDebeAnterior *= -1
         Else
             Mensajin("SE HA PRODUCIDO UN ERROR AL OBTENER EL SALDO ANTERIOR")
             Return False
@@ -283,6 +285,7 @@ Public Class FormMayor
 
             cols = New DataColumn
             cols.ColumnName = "FECHA"
+            cols.DataType = System.Type.GetType("System.DateTime")
             tMayor.Columns.Add(cols)
 
             cols = New DataColumn

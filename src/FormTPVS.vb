@@ -157,7 +157,7 @@ Public Class FormTPVS
                 PararMensajin()
 
                 ' Reloads after saving. A failure only warns the user, and the form still closes.
-                If Not CargarTiposDocumento() Then
+                If Not CargaTPVs() Then
                     MsgBox("No se ha podido recargar el fichero de tipos de TPVs. Reinicie aplicación.", MsgBoxStyle.Critical)
                 End If
 
