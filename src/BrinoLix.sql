@@ -344,6 +344,15 @@ CREATE TABLE D_IMPUESTOS_COMPRAS (
     Importe SINGLE NOT NULL DEFAULT 0
 );
 
+-- Tax bases per invoice (ClassFactura), like D_IMPUESTOS_COMPRAS.
+CREATE TABLE D_IMPUESTOS_FACTURAS (
+    Id INTEGER PRIMARY KEY AUTOINCREMENT,
+    IdDocumento INTEGER NOT NULL,
+    Base SINGLE NOT NULL DEFAULT 0,
+    Porcentaje SINGLE NOT NULL DEFAULT 0,
+    Importe SINGLE NOT NULL DEFAULT 0
+);
+
 -- ---------------------------------------------------------------------------------------------
 -- Payments, cash closings, advances, gift cards, bonuses
 -- ---------------------------------------------------------------------------------------------
@@ -645,6 +654,13 @@ CREATE VIEW V_TARJETAS_REGALO AS
 SELECT T.Id, T.NumTarjeta, T.IdCliente, T.IdFactura, T.Alta, T.Vencimiento, C.NombreRazon AS Comprador,
        T.Beneficiario, T.Importe, T.Saldo
 FROM TARJETAS_REGALO AS T LEFT JOIN CLIENTES AS C ON C.Id=T.IdCliente;
+
+-- Bonos con las unidades que quedan por consumir (líneas de factura con ContraIdBonoDetalle).
+CREATE VIEW V_BONOS AS
+SELECT B.Id, B.NumBono, B.Fecha, B.IdCliente, C.NombreRazon AS Cliente, B.Concepto, B.Importe, B.IdFactura,
+       (SELECT IFNULL(SUM(D.Cantidad),0) FROM BONOS_DETALLE AS D WHERE D.IdBono=B.Id)
+       - (SELECT IFNULL(SUM(L.Cantidad),0) FROM D_FACTURAS_LINEAS AS L INNER JOIN BONOS_DETALLE AS D ON D.Id=L.ContraIdBonoDetalle WHERE D.IdBono=B.Id) AS Pendiente
+FROM BONOS AS B LEFT JOIN CLIENTES AS C ON C.Id=B.IdCliente;
 
 -- ---------------------------------------------------------------------------------------------
 -- Rows the first start needs. The first run itself writes the company data (DATOS EMPRESA) and
