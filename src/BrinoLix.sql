@@ -590,20 +590,13 @@ FROM (MOVIMIENTOS AS M INNER JOIN D_COMPRAS AS C ON C.Id=M.IdDocumento)
      LEFT JOIN FORMAS AS FO ON FO.Id=M.IdForma
 WHERE M.TipoDoc='C';
 
--- Output tax per invoice and rate (FormImpuestos sums Base, Impuesto and Total per Tipo). As the
--- documents do: each line's amount less the document discount, rounded, is the base; its tax
--- rounded; summed per rate.
+-- Output tax per invoice and rate (FormImpuestos sums Base, Impuesto and Total per Tipo): the bases
+-- each invoice stores per rate, as the invoice shows them.
 CREATE VIEW V_IMPUESTO_REPERCUTIDO AS
-SELECT IdDocumento, EsAnticipo, Fecha, Documento, Factura, Titular,
-       CAST(SUM(BaseLinea) AS REAL) AS Base, Tipo, CAST(SUM(ImpuestoLinea) AS REAL) AS Impuesto,
-       CAST(SUM(BaseLinea)+SUM(ImpuestoLinea) AS REAL) AS Total
-FROM (SELECT F.Id AS IdDocumento, F.EsAnticipo, F.Fecha, F.NumDocumento AS Documento,
-             F.NumFactura AS Factura, F.Cliente AS Titular, L.Impuesto AS Tipo,
-             ROUND(L.Importe*(1-F.PorDescuento/100.0),2) AS BaseLinea,
-             ROUND(ROUND(L.Importe*(1-F.PorDescuento/100.0),2)*L.Impuesto/100.0,2) AS ImpuestoLinea
-      FROM D_FACTURAS_LINEAS AS L INNER JOIN D_FACTURAS AS F ON F.Id=L.IdDocumento
-      WHERE L.LineaAlbaranPrincipal=0)
-GROUP BY IdDocumento, EsAnticipo, Fecha, Documento, Factura, Titular, Tipo;
+SELECT F.Id AS IdDocumento, F.EsAnticipo, F.Fecha, F.NumDocumento AS Documento, F.NumFactura AS Factura,
+       F.Cliente AS Titular, I.Base, I.Porcentaje AS Tipo, I.Importe AS Impuesto,
+       CAST(I.Base+I.Importe AS REAL) AS Total
+FROM D_IMPUESTOS_FACTURAS AS I INNER JOIN D_FACTURAS AS F ON F.Id=I.IdDocumento;
 
 -- Input tax: the bases each purchase stores per rate.
 CREATE VIEW V_IMPUESTO_SOPORTADO AS

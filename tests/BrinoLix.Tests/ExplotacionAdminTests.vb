@@ -166,13 +166,15 @@ Public Class ExplotacionAdminTests
     ' ---------------------------------------------------------------------------------------------
 
     <Fact>
-    Public Sub ImpuestoRepercutidoDelMesSumaPorTipoConElDescuentoDelDocumento()
+    Public Sub ImpuestoRepercutidoDelMesSumaPorTipoLasBasesDeLasFacturas()
         NuevaBase()
         CargarMaestros()
         Dim mes As New Date(Today.AddMonths(-1).Year, Today.AddMonths(-1).Month, 10)
-        Factura(1, mes, 165, 0, 1, New Single(,) {{100, 21, 0, 0}, {50, 10, 0, 0}})
-        Factura(1, mes.AddDays(5), 217.8, 10, 1, New Single(,) {{200, 21, 0, 0}})
-        Factura(1, mes.AddMonths(1), 121, 0, 1, New Single(,) {{100, 21, 0, 0}})
+        ' The bases per rate as ClassFactura stores them with the invoice (base after the document's discount).
+        For Each b As Single() In {New Single() {Factura(1, mes, 165), 100, 21, 21}, New Single() {1, 50, 10, 5},
+                                   New Single() {Factura(1, mes.AddDays(5), 217.8), 180, 21, 37.8}, New Single() {Factura(1, mes.AddMonths(1), 121), 100, 21, 21}}
+            Sql("INSERT INTO D_IMPUESTOS_FACTURAS (IdDocumento, Base, Porcentaje, Importe) VALUES (@p0, @p1, @p2, @p3)", CInt(b(0)), b(1), b(2), b(3))
+        Next
 
         Dim f As FormImpuestos = Abrir(New FormImpuestos With {.tipo = "REPERCUTIDO"})
         Dim suma As DataRow = CType(f.Dgv.DataSource, DataTable).Select("Factura='SUMA AL 21,00%'")(0)
