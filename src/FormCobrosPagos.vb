@@ -127,7 +127,7 @@ Public Class FormCobrosPagos
                 .Add("@pIdCierre", 0)
                 .Add("@pIdTPV", puestoIdTPV)
                 .Add("@pIdUsuario", idUsuario)
-                .Add("@pFecha", Now)
+                .Add("@pFecha", CDate(Now.ToShortDateString))
                 .Add("@pIdForma", forma.Key)
                 .Add("@pImporte", importe * signo)
                 .Add("@pNotas", TextBoxNotas.Text)
