@@ -63,10 +63,15 @@ Public Class ExplotacionAdminTests
     <Fact>
     Public Sub MayorDeClienteConFacturaYCobroDaElSaldoDeudor()
         NuevaBase()
+        CargarMaestros()
         Dim cc As Integer = Cliente("FERRETERIA PEPE", "B1")
         Factura(cc, Today.AddYears(-2), 50)
         Dim id As Integer = Factura(cc, Today.AddDays(-10), 121)
-        Movimiento("F", id, Today.AddDays(-5), 100)
+        ' Collected today through the collections window, as the invoice's COBRAR does.
+        Dim cobro As FormCobrosPagos = Abrir(New FormCobrosPagos With {.idDocumento = id, .total = 121, .pendiente = 121, .idUsuario = 1})
+        cobro.TextBoxImporte.Text = "100"
+        cobro.ButtonAnotar.PerformClick()
+        cobro.Close()
 
         Dim f As New FormMayor
         f.cAsociada.TipoTitular = "CLIENTE"
