@@ -55,11 +55,11 @@ Public Class ClassBD
         Dim dt As New DataTable(If(String.IsNullOrEmpty(nombreTabla), "TABLA", nombreTabla))
         Using da As DbDataAdapter = Factoria.CreateDataAdapter()
             da.SelectCommand = cmd
-            ' Con clave, las columnas traen también su clave y su autonumérico (filas nuevas de las rejillas).
-            If clavePrimaria Then da.MissingSchemaAction = MissingSchemaAction.AddWithKey
             da.Fill(dt)
         End Using
         If clavePrimaria AndAlso dt.Columns.Count > 0 Then dt.PrimaryKey = New DataColumn() {dt.Columns(0)}
+        ' Las filas nuevas de las rejillas toman una clave provisional (-1, -2...); la base de datos pone el autonumérico.
+        If clavePrimaria AndAlso dt.Columns.Count > 0 Then dt.Columns(0).AutoIncrement = True : dt.Columns(0).AutoIncrementSeed = -1 : dt.Columns(0).AutoIncrementStep = -1
         Return dt
     End Function
 
