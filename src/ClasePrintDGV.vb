@@ -1,4 +1,3 @@
-Imports System.Drawing.Printing
 ''' <summary>
 ''' Imprime las columnas y filas visibles de un DataGridView como un listado paginado con su título.
 ''' Los márgenes (centésimas de pulgada) y el tamaño de fuente se fijan antes de cada impresión.

@@ -1,4 +1,3 @@
-Imports System.Data.Common
 
 ''' <summary>
 ''' Acceso a la base de datos. Las clases de negocio heredan de ella y los formularios la instancian:

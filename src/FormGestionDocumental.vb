@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>
 ''' Document management of a customer ("C") or supplier ("P") card. The files of a titular live in

@@ -1,4 +1,3 @@
-Imports System.Drawing.Printing
 
 ''' <summary>
 ''' Diálogo de impresión de un documento. El llamador rellena cImpresion.entidad antes de abrirlo;

@@ -4,11 +4,6 @@
 ' file named by Data Source as a SQLite database through Mono.Data.Sqlite; its command rewrites the Access SQL
 ' that the program sends and SQLite lacks, and binds parameters by position as OLE DB does; its reader gives the
 ' columns the .NET types the Access provider gives; LIKE folds case as Access does.
-Imports System.Data
-Imports System.Data.Common
-Imports System.Globalization
-Imports System.Text.RegularExpressions
-Imports Mono.Data.Sqlite
 
 Public NotInheritable Class AccessFactory
     Inherits DbProviderFactory

@@ -3,9 +3,6 @@
 ' It compacts that database, here a SQLite file, with VACUUM. Mono's Process.Start splits the argument
 ' string by shell rules, so the backslashes of the folder are lost on the way: the folder is found again by
 ' walking the file system along what is left of it.
-Imports System.IO
-Imports System.Text.RegularExpressions
-Imports Mono.Data.Sqlite
 
 Module Compactador2012
 

@@ -1,9 +1,6 @@
 ' Stand-in for Microsoft.Office.Interop.Excel, Excel's COM interop assembly, which needs Excel and COM.
 ' It has only the members ClassImportar calls: a workbook opened here lists the sheet names of the
 ' .xlsx/.xls file, read through ExcelDataReader. Nothing else of Excel is replaced.
-Imports System.Collections.Generic
-Imports System.IO
-Imports ExcelDataReader
 
 Public Class Application
     Public ReadOnly Property Workbooks As New Workbooks

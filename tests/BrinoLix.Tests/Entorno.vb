@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports Mono.Data.Sqlite
 
 ' The program keeps its state in ModuleMain's globals: tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>

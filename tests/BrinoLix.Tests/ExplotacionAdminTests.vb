@@ -1,4 +1,3 @@
-Imports System.Reflection
 
 ''' <summary>
 ''' Explotación (ledgers, entries, taxes, 347, commissions, statistics), advances and administration

@@ -1,4 +1,3 @@
-Imports System.Reflection
 
 ''' <summary>Start-up rules (first run, station, server role, login, trial) and the password and data-folder dialogs.</summary>
 Public Class StartTests
