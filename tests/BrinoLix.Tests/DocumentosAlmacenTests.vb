@@ -379,4 +379,42 @@ Public Class DocumentosAlmacenTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub SubfamiliaNuevaYEditadaEnSuFamilia()
+        NuevaBase()
+        Ejecutar("INSERT INTO FAMILIAS (Descripcion) VALUES ('PINTURA')")
+        dicFamilias = New Dictionary(Of Integer, String) From {{1, "GENERAL"}, {2, "PINTURA"}}
+        Dim f As New FormSubfamilia
+        f.Show()
+        f.ButtonAceptar.PerformClick()
+        Assert.Equal("FALTA SUBFAMILIA", f.LabelMensajin.Text)
+        f.TextBoxSubfamilia.Text = "ESMALTES"
+        f.ComboBoxFamilias.SelectedIndex = 1
+        f.ButtonAceptar.PerformClick()
+        Assert.True(f.SeGrabo)
+        Dim id As Integer = CInt(Escalar("SELECT Id FROM SUBFAMILIAS WHERE Descripcion='ESMALTES' AND IdFamilia=2"))
+
+        Dim editar As New FormSubfamilia With {.SubfamiliaId = id, .SubfamiliaIdFamilia = 2, .SubfamiliaDescripcion = "ESMALTES"}
+        editar.Show()
+        Assert.Equal(2, CInt(editar.ComboBoxFamilias.SelectedValue))
+        editar.TextBoxSubfamilia.Text = "ESMALTES AL AGUA"
+        editar.ButtonAceptar.PerformClick()
+        Assert.Equal("ESMALTES AL AGUA", Escalar("SELECT Descripcion FROM SUBFAMILIAS WHERE Id=" & id))
+    End Sub
+
+    <Fact>
+    Public Sub ClientesSeBuscanPorCorreo()
+        NuevaBase()
+        Ejecutar("INSERT INTO CLIENTES (Nif, NombreRazon, Correo, Activo) VALUES ('43123456K', 'SUAREZ PEREZ, JUAN', 'juan@example.com', True)")
+        Ejecutar("INSERT INTO CLIENTES (Nif, NombreRazon, Correo, Activo) VALUES ('44999000P', 'RAMOS SL', 'ramos@example.com', True)")
+        Dim f As New FormClientes
+        f.Show()
+        f.ComboBoxFiltro.SelectedItem = "Correo"
+        f.RadioButtonContenga.Checked = True
+        f.TextBoxCadenaBuscar.Text = "juan@"
+        f.ButtonBuscar.PerformClick()
+        Assert.Equal("43123456K", CStr(f.Dgv.Rows.Cast(Of DataGridViewRow).Single().Cells("Nif").Value))
+        f.Close()
+    End Sub
+
 End Class
