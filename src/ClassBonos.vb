@@ -87,6 +87,20 @@ Public Class ClassBonos
     End Function
 
     ''' <summary>
+    ''' Busca el bono por Bono.NumBono y llena su Id y su IdCliente. Devuelve sus líneas con lo ya
+    ''' consumido de cada una (Consumido, nulo si nada), o Nothing si no existe o no se pudo leer.
+    ''' </summary>
+    Public Function ObtenerBonoDetalle() As DataTable
+        comandoSql = "SELECT D.Id, D.IdBono, D.Concepto, D.Cantidad, B.IdCliente, (SELECT SUM(L.Cantidad) FROM D_FACTURAS_LINEAS AS L WHERE L.ContraIdBonoDetalle=D.Id) AS Consumido FROM BONOS AS B INNER JOIN BONOS_DETALLE AS D ON D.IdBono=B.Id WHERE B.NumBono=@pNumBono ORDER BY D.Id"
+        listaParametros = New Dictionary(Of String, Object) From {{"@pNumBono", Bono.NumBono}}
+        tResp = EjecutarConsulta("", "", False, "")
+        If tResp Is Nothing OrElse tResp.Rows.Count = 0 Then Return Nothing
+        Bono.Id = CInt(tResp.Rows(0)("IdBono"))
+        Bono.IdCliente = CInt(tResp.Rows(0)("IdCliente"))
+        Return tResp
+    End Function
+
+    ''' <summary>
     ''' Bonos con unidades pendientes de consumir.
     ''' </summary>
     Public Function ObtenerBonosActivos() As DataTable

@@ -105,7 +105,16 @@ Public Class ClassFactura
         Dim idLinea As Integer = EjecutarComandoConTrasaccion(False, False, True, False, True, "")
         If idLinea < 1 Then Return 0
         If CInt(valor("IdAlbaran")) = 0 AndAlso Not MoverStock(CInt(valor("IdArticulo")), CSng(valor("Cantidad"))) Then Return 0
+        If Not MoverSaldoTarjeta(CInt(valor("IdTarjetaRegalo")), CSng(valor("Importe"))) Then Return 0
         Return idLinea
+    End Function
+
+    ''' <summary>
+    ''' Una línea pagada con tarjeta regalo (IdTarjetaRegalo) tiene importe negativo: sumarlo al saldo
+    ''' lo gasta, restarlo lo devuelve.
+    ''' </summary>
+    Private Function MoverSaldoTarjeta(ByVal idTarjeta As Integer, ByVal importe As Single) As Boolean
+        Return idTarjeta < 1 OrElse ComandoConTransaccion("UPDATE TARJETAS_REGALO SET Saldo=Saldo+@p0 WHERE Id=@p1", importe, idTarjeta) > 0
     End Function
 
     ''' <summary>
@@ -177,6 +186,7 @@ Public Class ClassFactura
         Return EnTransaccion(Function()
                                  If ComandoConTransaccion("DELETE * FROM D_FACTURAS_LINEAS WHERE Id=@p0", linea.Id) < 1 Then Return False
                                  If linea.IdAlbaran = 0 AndAlso Not MoverStock(linea.IdArticulo, -linea.Cantidad) Then Return False
+                                 If Not MoverSaldoTarjeta(linea.IdTarjetaRegalo, -linea.Importe) Then Return False
                                  Return GrabarTotalesConConexion()
                              End Function)
     End Function
@@ -203,6 +213,7 @@ Public Class ClassFactura
                 If ComandoConTransaccion(String.Format("UPDATE D_FACTURAS_LINEAS SET {0} WHERE Id=@p{1}", String.Join(", ", cambios), cambios.Count), valores.ToArray) < 1 Then Return False
                 If ComandoConTransaccion("UPDATE D_FACTURAS_LINEAS SET Importe=(PVP-PVP*Descuento/100)*Cantidad WHERE Id=@p0", linea.Id) < 1 Then Return False
                 If linea.IdAlbaran = 0 AndAlso Not (MoverStock(lineaOld.IdArticulo, -lineaOld.Cantidad) AndAlso MoverStock(linea.IdArticulo, linea.Cantidad)) Then Return False
+                If Not MoverSaldoTarjeta(linea.IdTarjetaRegalo, linea.Importe - lineaOld.Importe) Then Return False
                 Return GrabarTotalesConConexion()
             End Function)
     End Function
@@ -362,7 +373,8 @@ Public Class ClassFactura
     ''' <summary>
     ''' Borra la factura: libera su número, devuelve el stock de sus líneas (no el de las de albarán,
     ''' cuyo albarán vuelve a quedar sin facturar), borra sus bases, sus cobros, sus apuntes de anticipo
-    ''' (corrigiendo el saldo del cliente) y el bono o la tarjeta regalo que se vendió con ella.
+    ''' (corrigiendo el saldo del cliente) y el bono o la tarjeta regalo que se vendió con ella. Lo
+''' pagado con tarjeta regalo vuelve a su saldo.
     ''' </summary>
     Public Function EliminarDocumento() As Boolean
         If Not ObtenerDocumento() Then Return False
@@ -371,6 +383,7 @@ Public Class ClassFactura
                 If ComandoConTransaccion("DELETE * FROM D_FACTURAS WHERE Id=@p0", entidad.Id) < 1 OrElse Not LiberarNumeroConConexion() Then Return False
                 For Each dr As DataRow In entidad.LineasDocumento.Rows
                     If CInt(dr("IdAlbaran")) = 0 AndAlso Not MoverStock(CInt(dr("IdArticulo")), -CSng(dr("Cantidad"))) Then Return False
+                    If Not MoverSaldoTarjeta(CInt(dr("IdTarjetaRegalo")), -CSng(dr("Importe"))) Then Return False
                 Next
                 comandoSql = "SELECT ClienteId, SUM(Debe) AS SDebe, SUM(Haber) AS SHaber FROM ANTICIPOS_CLIENTES WHERE DocumentoId=@pDocumentoId GROUP BY ClienteId"
                 listaParametros = New Dictionary(Of String, Object) From {{"@pDocumentoId", entidad.Id}}

@@ -1395,11 +1395,90 @@ Public Class FormDFactura
         Dim miCodigo As String = CType(sender, TextBox).Text.Trim
         If e.KeyCode = Keys.Enter AndAlso miCodigo.Length > 0 Then
             If Not ObtenerArticuloPorCodigo(miCodigo) Then
-                Mensajin("EL ARTÍCULO NO EXISTE ATENDIENDO A SU CÓDIGO", True)
+                If miCodigo.ToUpper Like "TR#####*" Then
+                    PagarConTarjetaRegalo(miCodigo.ToUpper)
+                ElseIf miCodigo.ToUpper Like "B#####*" Then
+                    ConsumirBono(miCodigo.ToUpper)
+                Else
+                    Mensajin("EL ARTÍCULO NO EXISTE ATENDIENDO A SU CÓDIGO", True)
+                End If
             End If
             ButtonLineaAceptar.Focus()
         End If
     End Sub
+
+    ''' <summary>
+    ''' Un número de tarjeta regalo (TRyy###) en CODIGO paga parte de la factura: una línea sin
+    ''' impuesto de menos su saldo, como mucho el total. ClassFactura baja el saldo al grabarla.
+    ''' </summary>
+    Private Sub PagarConTarjetaRegalo(ByVal numero As String)
+        Dim cTarjeta As New ClassTarjetaRegalo
+        cTarjeta.Tarjeta = New ClassEntidadTarjetaRegalo
+        cTarjeta.Tarjeta.NumTarjeta = numero
+        If Not cTarjeta.ObtenerTarjeta() Then
+            Mensajin("LA TARJETA REGALO NO EXISTE", True)
+            Exit Sub
+        End If
+        ' Lo pagado en líneas aún sin grabar no ha bajado todavía el saldo.
+        Dim importe As Single = Math.Min(cTarjeta.Tarjeta.Saldo + SumaLineasSinGrabar("IdTarjetaRegalo", cTarjeta.Tarjeta.Id, "Importe"), cFactura.entidad.Total)
+        If cTarjeta.Tarjeta.Vencimiento < Now.Date Then
+            Mensajin("LA TARJETA REGALO ESTÁ VENCIDA", True)
+        ElseIf importe <= 0 Then
+            Mensajin("LA TARJETA REGALO NO TIENE SALDO O LA FACTURA NO TIENE IMPORTE", True)
+        Else
+            CancelarEdicionLinea()
+            cLinea.IdArticulo = -4
+            cLinea.Codigo = "TARJETA-REGALO"
+            cLinea.Concepto = String.Format("PAGO CON TARJETA REGALO Nº {0}", numero)
+            cLinea.Cantidad = 1
+            cLinea.PVP = -importe
+            cLinea.Importe = -importe
+            cLinea.IdTarjetaRegalo = cTarjeta.Tarjeta.Id
+            GestionaLineaGrid()
+            ReseteaLinea()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Un número de bono (Byy###) en CODIGO consume una unidad de su primera línea a la que le quedan:
+    ''' una línea a precio 0 enlazada por ContraIdBonoDetalle. Con titular, solo un bono suyo.
+    ''' </summary>
+    Private Sub ConsumirBono(ByVal numero As String)
+        Dim cBonos As New ClassBonos
+        cBonos.Bono = New ClassEntidadBono
+        cBonos.Bono.NumBono = numero
+        Dim detalle As DataTable = cBonos.ObtenerBonoDetalle()
+        If detalle Is Nothing Then
+            Mensajin("EL BONO NO EXISTE", True)
+            Exit Sub
+        ElseIf cFactura.entidad.IdCliente > 1 AndAlso cBonos.Bono.IdCliente <> cFactura.entidad.IdCliente Then
+            Mensajin("EL BONO ES DE OTRO CLIENTE", True)
+            Exit Sub
+        End If
+        For Each d As DataRow In detalle.Rows
+            ' Lo consumido en líneas aún sin grabar no consta todavía en la base de datos.
+            If CSng(d("Cantidad")) > If(IsDBNull(d("Consumido")), 0, CSng(d("Consumido"))) + SumaLineasSinGrabar("ContraIdBonoDetalle", CInt(d("Id")), "Cantidad") Then
+                CancelarEdicionLinea()
+                cLinea.IdArticulo = -2
+                cLinea.Codigo = "BONO"
+                cLinea.Concepto = String.Format("BONO Nº {0}: {1}", numero, d("Concepto"))
+                cLinea.Cantidad = 1
+                cLinea.ContraIdBonoDetalle = CInt(d("Id"))
+                GestionaLineaGrid()
+                ReseteaLinea()
+                Exit Sub
+            End If
+        Next
+        Mensajin("AL BONO NO LE QUEDAN UNIDADES", True)
+    End Sub
+
+    Private Function SumaLineasSinGrabar(ByVal enlace As String, ByVal id As Integer, ByVal columna As String) As Single
+        Dim suma As Single = 0
+        For Each fila As DataGridViewRow In DgvLineas.Rows
+            If CInt(fila.Cells("Id").Value) = 0 AndAlso CInt(fila.Cells(enlace).Value) = id Then suma += CSng(fila.Cells(columna).Tag)
+        Next
+        Return suma
+    End Function
 
     Private Function ObtenerArticuloPorCodigo(ByVal codigo As String) As Boolean
         Dim haEncontrado As Boolean = False

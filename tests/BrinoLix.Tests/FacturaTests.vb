@@ -121,4 +121,40 @@ Public Class FacturaTests
         Assert.True(anticipo.ComprobarBorrarFacturaAnticipo(2))
     End Sub
 
+    ''' <summary>Añade a la factura una línea sin artículo ni impuesto, de 1 a pvp, con enlace = id.</summary>
+    Private Sub AnadirLinea(f As ClassFactura, pvp As Single, enlace As String, id As Integer)
+        Dim r As DataRow = f.entidad.LineasDocumento.Rows.Add(f.entidad.LineasDocumento.Rows(1).ItemArray)
+        r("IdArticulo") = 0 : r("Cantidad") = 1 : r("PVP") = pvp : r("Importe") = pvp : r("Impuesto") = 0 : r(enlace) = id
+    End Sub
+
+    <Fact>
+    Public Sub TarjetaRegaloPagaParteDeLaFacturaYRecuperaSuSaldoAlBorrarla()
+        Dim f As ClassFactura = FacturaPreparada()
+        Dim tarjeta As New ClassTarjetaRegalo With {.Tarjeta = New ClassEntidadTarjetaRegalo With {.IdCliente = 1, .Importe = 20, .Saldo = 20}}
+        Assert.True(tarjeta.GrabarTarjeta())
+        AnadirLinea(f, -12, "IdTarjetaRegalo", tarjeta.Tarjeta.Id)
+        Assert.True(f.GrabarNuevoDocumento())
+        Assert.True(tarjeta.ObtenerTarjeta())
+        Assert.Equal(8.0F, tarjeta.Tarjeta.Saldo)
+        Dim borrar As New ClassFactura
+        borrar.entidad.Id = f.entidad.Id
+        Assert.True(borrar.EliminarDocumento())
+        Assert.True(tarjeta.ObtenerTarjeta())
+        Assert.Equal(20.0F, tarjeta.Tarjeta.Saldo)
+    End Sub
+
+    <Fact>
+    Public Sub UnidadDeBonoConsumidaEnUnaFacturaPoneElBonoEnUso()
+        Dim f As ClassFactura = FacturaPreparada()
+        Ejecutar("INSERT INTO BONOS (Id,NumBono,IdCliente) VALUES (1,'B26001',1)")
+        Ejecutar("INSERT INTO BONOS_DETALLE (Id,IdBono,Concepto,Cantidad) VALUES (5,1,'SESION',3)")
+        Dim bonos As New ClassBonos With {.Bono = New ClassEntidadBono With {.NumBono = "B26001"}}
+        Assert.True(IsDBNull(bonos.ObtenerBonoDetalle().Rows(0)("Consumido")))
+        Assert.False(bonos.BonoEnUso())
+        AnadirLinea(f, 0, "ContraIdBonoDetalle", 5)
+        Assert.True(f.GrabarNuevoDocumento())
+        Assert.Equal(1.0, CDbl(bonos.ObtenerBonoDetalle().Rows(0)("Consumido")), 2)
+        Assert.True(bonos.BonoEnUso())
+    End Sub
+
 End Class
