@@ -692,6 +692,7 @@ Public Class FormDFactura
                     nuevaCant = cantOriginal + cLinea.Cantidad
                     nuevoImporte = ((cLinea.PVP - (cLinea.PVP * (cLinea.Descuento / 100))) * nuevaCant)
                     cLinea.Cantidad = nuevaCant
+                    cLinea.Importe = nuevoImporte
                 Else
                     nuevaCant = cLinea.Cantidad
                     nuevoImporte = cLinea.Importe

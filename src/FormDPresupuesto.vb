@@ -611,6 +611,7 @@ Public Class FormDPresupuesto
                     nuevaCant = cantOriginal + cLinea.Cantidad
                     nuevoImporte = ((cLinea.PVP - (cLinea.PVP * (cLinea.Descuento / 100))) * nuevaCant)
                     cLinea.Cantidad = nuevaCant
+                    cLinea.Importe = nuevoImporte
                 Else
                     nuevaCant = cLinea.Cantidad
                     nuevoImporte = cLinea.Importe
