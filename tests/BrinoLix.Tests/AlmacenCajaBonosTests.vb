@@ -1,15 +1,6 @@
 ''' <summary>Ficha de artículo (ClassAlmacen), cierre de caja (ClassCaja), bonos y tarjetas regalo.</summary>
 Public Class AlmacenCajaBonosTests
 
-    Private Function Sql(texto As String, ParamArray valores() As Object) As Object
-        Dim bd As New ClassBD With {.comandoSql = texto, .listaParametros = New Dictionary(Of String, Object)}
-        For i As Integer = 0 To valores.Length - 1
-            bd.listaParametros.Add("@p" & i, valores(i))
-        Next
-        If texto.StartsWith("SELECT") Then Return bd.EjecutarEscalar()
-        Return bd.EjecutarComando(texto.StartsWith("INSERT"))
-    End Function
-
     ''' <summary>Un artículo como lo entrega la ficha al grabar.</summary>
     Private Function Articulo(codigo As String, Optional tipo As TipoDeArticulo = TipoDeArticulo.Normal) As ClassAlmacen
         Dim c As New ClassAlmacen

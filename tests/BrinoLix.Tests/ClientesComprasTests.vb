@@ -11,12 +11,6 @@ Public Class ClientesComprasTests
         Return c
     End Function
 
-    Private Function Escalar(sql As String) As Object
-        Dim bd As New ClassBD
-        bd.comandoSql = sql
-        Return bd.EjecutarEscalar()
-    End Function
-
     <Fact>
     Public Sub ClienteSeInsertaLeeYActualiza()
         NuevaBase()
@@ -94,10 +88,10 @@ Public Class ClientesComprasTests
         Dim compra As ClassCompra = GrabarCompra()
         Dim id As Integer = compra.entidad.Id
         Assert.StartsWith("C", compra.entidad.NumDocumento)
-        Assert.Equal(2L, CLng(Escalar("SELECT COUNT(*) FROM D_COMPRAS_LINEAS WHERE IdDocumento=" & id)))
-        Assert.Equal(15.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Codigo='EXIST'")))
-        Assert.Equal(3.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Codigo='NUEVO'")))
-        Assert.Equal(30.0, CDbl(Escalar("SELECT Base FROM D_IMPUESTOS_COMPRAS WHERE IdDocumento=" & id)), 2)
+        Assert.Equal(2L, CLng(Sql("SELECT COUNT(*) FROM D_COMPRAS_LINEAS WHERE IdDocumento=" & id)))
+        Assert.Equal(15.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Codigo='EXIST'")))
+        Assert.Equal(3.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Codigo='NUEVO'")))
+        Assert.Equal(30.0, CDbl(Sql("SELECT Base FROM D_IMPUESTOS_COMPRAS WHERE IdDocumento=" & id)), 2)
     End Sub
 
     <Fact>
@@ -109,14 +103,14 @@ Public Class ClientesComprasTests
         f.TextBoxImporte.Text = "12,10"
         f.ButtonAnotar.PerformClick()
         Assert.Equal(20.0F, f.pendiente)
-        Assert.Equal(20.0, CDbl(Escalar("SELECT Pendiente FROM D_COMPRAS WHERE Id=" & compra.entidad.Id)), 2)
-        Assert.Equal(-12.1, CDbl(Escalar("SELECT Importe FROM MOVIMIENTOS WHERE TipoDoc='C'")), 2)
+        Assert.Equal(20.0, CDbl(Sql("SELECT Pendiente FROM D_COMPRAS WHERE Id=" & compra.entidad.Id)), 2)
+        Assert.Equal(-12.1, CDbl(Sql("SELECT Importe FROM MOVIMIENTOS WHERE TipoDoc='C'")), 2)
 
         Respuesta = DialogResult.Yes
         f.ButtonBorrar.PerformClick()
         Assert.Equal(32.1F, f.pendiente)
         Assert.Single(f.listaAsientosBorrados)
-        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM MOVIMIENTOS")))
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM MOVIMIENTOS")))
         f.Close()
     End Sub
 
@@ -133,12 +127,12 @@ Public Class ClientesComprasTests
         f.Show()
         f.ButtonAnotar.PerformClick()
         Assert.Equal(0.0F, f.pendiente)
-        Assert.Equal(100.0, CDbl(Escalar("SELECT AnticipoDebe FROM CLIENTES WHERE Id=" & idCliente)), 2)
-        Assert.Equal(100.0, CDbl(Escalar("SELECT Debe FROM ANTICIPOS_CLIENTES WHERE DocumentoId=" & idFactura)), 2)
+        Assert.Equal(100.0, CDbl(Sql("SELECT AnticipoDebe FROM CLIENTES WHERE Id=" & idCliente)), 2)
+        Assert.Equal(100.0, CDbl(Sql("SELECT Debe FROM ANTICIPOS_CLIENTES WHERE DocumentoId=" & idFactura)), 2)
         Respuesta = DialogResult.Yes
         f.ButtonBorrar.PerformClick()
         Assert.Equal(100.0F, f.pendiente)
-        Assert.Equal(0.0, CDbl(Escalar("SELECT AnticipoDebe FROM CLIENTES WHERE Id=" & idCliente)), 2)
+        Assert.Equal(0.0, CDbl(Sql("SELECT AnticipoDebe FROM CLIENTES WHERE Id=" & idCliente)), 2)
         f.Close()
     End Sub
 
@@ -148,9 +142,9 @@ Public Class ClientesComprasTests
         Dim borrar As New ClassCompra
         borrar.entidad.Id = compra.entidad.Id
         Assert.True(borrar.EliminarDocumento())
-        Assert.Equal(10.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Codigo='EXIST'")))
-        Assert.Equal(0.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Codigo='NUEVO'")))
-        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM D_COMPRAS")))
+        Assert.Equal(10.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Codigo='EXIST'")))
+        Assert.Equal(0.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Codigo='NUEVO'")))
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM D_COMPRAS")))
     End Sub
 
 End Class

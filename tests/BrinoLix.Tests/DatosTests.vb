@@ -1,14 +1,6 @@
 ''' <summary>The data layer (ClassBD) through the classes that inherit it.</summary>
 Public Class DatosTests
 
-    Private Function Escalar(sql As String, ParamArray valores() As Object) As Object
-        Dim bd As New ClassBD With {.comandoSql = sql, .listaParametros = New Dictionary(Of String, Object)}
-        For i As Integer = 0 To valores.Length - 1
-            bd.listaParametros.Add("@p" & i, valores(i))
-        Next
-        Return bd.EjecutarEscalar()
-    End Function
-
     <Fact>
     Public Sub AlbaranGrabadoSeLeeConSusLineasYMueveElStock()
         NuevaBase()
@@ -28,8 +20,8 @@ Public Class DatosTests
         Assert.True(leido.ObtenerLineas())
         Assert.Equal(1, leido.entidad.LineasDocumento.Rows.Count)
         Assert.Equal(3.0F, CSng(leido.entidad.LineasDocumento.Rows(0)("Cantidad")))
-        Assert.Equal(albaran.entidad.NumDocumento, Escalar("SELECT NumDocumento FROM D_ALBARANES WHERE Id=@p0", albaran.entidad.Id))
-        Assert.Equal(7.0F, CSng(Escalar("SELECT Stock FROM ALMACEN WHERE Id=@p0", idArticulo)))
+        Assert.Equal(albaran.entidad.NumDocumento, Sql("SELECT NumDocumento FROM D_ALBARANES WHERE Id=@p0", albaran.entidad.Id))
+        Assert.Equal(7.0F, CSng(Sql("SELECT Stock FROM ALMACEN WHERE Id=@p0", idArticulo)))
     End Sub
 
     <Fact>
@@ -44,8 +36,8 @@ Public Class DatosTests
         Assert.True(bd.EjecutarComandoConTrasaccion() < 1)
         bd.CerrarConexion(True, False)
 
-        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM FAMILIAS WHERE Descripcion=@p0", "FERRETERIA")))
-        Assert.Equal("ERROR", Escalar("SELECT * FROM NO_EXISTE"))
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM FAMILIAS WHERE Descripcion=@p0", "FERRETERIA")))
+        Assert.Equal("ERROR", Sql("SELECT * FROM NO_EXISTE"))
     End Sub
 
     <Fact>
@@ -69,7 +61,7 @@ Public Class DatosTests
         bd.CerrarConexion(True, True)
 
         ' A freed number is given again before the counter moves on.
-        Escalar("UPDATE CONTADORES SET NumerosLibres=@p0 WHERE Documento=@p1", CStr(primero), "ALBARAN")
+        Sql("UPDATE CONTADORES SET NumerosLibres=@p0 WHERE Documento=@p1", CStr(primero), "ALBARAN")
         bd.CrearConexion(True)
         Assert.Equal(primero, bd.ObtenerNumeroDocumento(True, "ALBARAN"))
         Assert.Equal(primero + 2, bd.ObtenerNumeroDocumento(True, "ALBARAN"))

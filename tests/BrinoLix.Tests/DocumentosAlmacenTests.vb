@@ -1,20 +1,10 @@
 ''' <summary>Delivery notes, document lists, articles, families and warehouses, suppliers.</summary>
 Public Class DocumentosAlmacenTests
 
-    Private Function Escalar(sql As String) As Object
-        Dim bd As New ClassBD With {.comandoSql = sql}
-        Return bd.EjecutarEscalar()
-    End Function
-
     ''' <summary>A new database with ModuleMain's own reader (cDatos) in place, as Main leaves it.</summary>
     Private Sub Base()
         NuevaBase()
         GetType(ModuleMain).GetField("cDatos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, New ClassBD)
-    End Sub
-
-    Private Sub Ejecutar(sql As String)
-        Dim bd As New ClassBD With {.comandoSql = sql}
-        Assert.True(bd.EjecutarComando() > 0)
     End Sub
 
     ''' <summary>An article in warehouse 1 with stock control; a whole cost is stored as a whole number, as typed.</summary>
@@ -50,7 +40,7 @@ Public Class DocumentosAlmacenTests
         Respuesta = DialogResult.Yes
         f.Close()
         Assert.Equal("Hay cambios ¿Desea guardar estos cambios?", Mensajes.Single())
-        Assert.Equal("TORNILLERIA", Escalar("SELECT Descripcion FROM FAMILIAS WHERE Id=2"))
+        Assert.Equal("TORNILLERIA", Sql("SELECT Descripcion FROM FAMILIAS WHERE Id=2"))
         Assert.Equal("TORNILLERIA", dicFamilias(2))
     End Sub
 
@@ -63,20 +53,20 @@ Public Class DocumentosAlmacenTests
         f.Show()
         f.TextBoxPorcentaje.Text = "25"
         f.ButtonProcesar.PerformClick()
-        Assert.Equal(3.75, CDbl(Escalar("SELECT PVP1 FROM ALMACEN WHERE Id=" & entero)), 3)
-        Assert.Equal(12.5, CDbl(Escalar("SELECT PVP1 FROM ALMACEN WHERE Id=" & conImpuesto)), 3)
+        Assert.Equal(3.75, CDbl(Sql("SELECT PVP1 FROM ALMACEN WHERE Id=" & entero)), 3)
+        Assert.Equal(12.5, CDbl(Sql("SELECT PVP1 FROM ALMACEN WHERE Id=" & conImpuesto)), 3)
 
         ' PC total: the purchase tax is added on the cost as well.
         f.ComboBoxPrecio.SelectedIndex = 1
         f.TextBoxPorcentaje.Text = "20"
         f.ButtonProcesar.PerformClick()
-        Assert.Equal(12.7, CDbl(Escalar("SELECT PVP1 FROM ALMACEN WHERE Id=" & conImpuesto)), 3)
+        Assert.Equal(12.7, CDbl(Sql("SELECT PVP1 FROM ALMACEN WHERE Id=" & conImpuesto)), 3)
 
         ' No valid percentage: nothing changes.
         f.TextBoxPorcentaje.Text = "X"
         f.ButtonProcesar.PerformClick()
         Assert.Equal("PORCENTAJE NO VÁLIDO", f.LabelMensajin.Text)
-        Assert.Equal(12.7, CDbl(Escalar("SELECT PVP1 FROM ALMACEN WHERE Id=" & conImpuesto)), 3)
+        Assert.Equal(12.7, CDbl(Sql("SELECT PVP1 FROM ALMACEN WHERE Id=" & conImpuesto)), 3)
         f.Close()
     End Sub
 
@@ -85,25 +75,25 @@ Public Class DocumentosAlmacenTests
         NuevaBase()
         Dim idArticulo As Integer = NuevoArticulo("T6", 1, 10)
         Dim albaran As ClassAlbaran = AlbaranGrabado(idArticulo)
-        Assert.Equal(7.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(7.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
 
         ' The line goes from 3 to 1: two come back to the store.
-        Dim antes As New ClassEntidadLinea With {.Id = CInt(Escalar("SELECT Id FROM D_ALBARANES_LINEAS")), .IdArticulo = idArticulo,
+        Dim antes As New ClassEntidadLinea With {.Id = CInt(Sql("SELECT Id FROM D_ALBARANES_LINEAS")), .IdArticulo = idArticulo,
                                                  .Codigo = "T6", .Concepto = "TORNILLO", .Cantidad = 3, .PC = 1, .PVP = 2, .Importe = 6}
         Dim despues As New ClassEntidadLinea With {.Id = antes.Id, .IdArticulo = idArticulo, .Codigo = "T6", .Concepto = "TORNILLO",
                                                    .Cantidad = 1, .PC = 1, .PVP = 2, .Importe = 2}
         albaran.entidad.Total = 2
         Assert.True(albaran.ActualizarLinea(despues, antes))
-        Assert.Equal(9.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
-        Assert.Equal(1.0, CDbl(Escalar("SELECT Cantidad FROM D_ALBARANES_LINEAS")))
-        Assert.Equal(2.0, CDbl(Escalar("SELECT Total FROM D_ALBARANES")))
+        Assert.Equal(9.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(1.0, CDbl(Sql("SELECT Cantidad FROM D_ALBARANES_LINEAS")))
+        Assert.Equal(2.0, CDbl(Sql("SELECT Total FROM D_ALBARANES")))
 
         ' Deleting the note gives back the rest and leaves no lines; a note already gone is refused.
         Dim borrar As New ClassAlbaran
         borrar.entidad.Id = albaran.entidad.Id
         Assert.True(borrar.EliminarDocumento())
-        Assert.Equal(10.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
-        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM D_ALBARANES_LINEAS")))
+        Assert.Equal(10.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM D_ALBARANES_LINEAS")))
         Assert.False(borrar.EliminarDocumento())
     End Sub
 
@@ -114,14 +104,14 @@ Public Class DocumentosAlmacenTests
         Dim albaran As ClassAlbaran = AlbaranGrabado(idArticulo)
         albaran.entidad.Total = 0
         albaran.entidad.Concepto = ""
-        Dim linea As New ClassEntidadLinea With {.Id = CInt(Escalar("SELECT Id FROM D_ALBARANES_LINEAS")), .IdArticulo = idArticulo, .Cantidad = 3}
+        Dim linea As New ClassEntidadLinea With {.Id = CInt(Sql("SELECT Id FROM D_ALBARANES_LINEAS")), .IdArticulo = idArticulo, .Cantidad = 3}
         Assert.True(albaran.EliminarLinea(linea))
-        Assert.Equal(10.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
-        Assert.Equal(0.0, CDbl(Escalar("SELECT Total FROM D_ALBARANES")))
+        Assert.Equal(10.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(0.0, CDbl(Sql("SELECT Total FROM D_ALBARANES")))
 
         ' A line already gone changes nothing.
         Assert.False(albaran.EliminarLinea(linea))
-        Assert.Equal(10.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(10.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
     End Sub
 
     <Fact>
@@ -139,8 +129,8 @@ Public Class DocumentosAlmacenTests
         Respuesta = DialogResult.Yes
         f.ButtonBorrar.PerformClick()
         Assert.Single(Mensajes)
-        Assert.Equal(CLng(primero.entidad.Id), CLng(Escalar("SELECT Id FROM D_ALBARANES")))
-        Assert.Equal(7.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(CLng(primero.entidad.Id), CLng(Sql("SELECT Id FROM D_ALBARANES")))
+        Assert.Equal(7.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
         Assert.Equal(1, f.DgvDocumentos.Rows.Count)
         f.Close()
     End Sub
@@ -240,21 +230,21 @@ Public Class DocumentosAlmacenTests
         DScomun.Tables("ALMACENES").Rows.Add(Nothing, "TIENDA")
         Respuesta = DialogResult.Yes
         f.Close()
-        Assert.Equal("TIENDA", Escalar("SELECT Descripcion FROM ALMACENES WHERE Id=2"))
+        Assert.Equal("TIENDA", Sql("SELECT Descripcion FROM ALMACENES WHERE Id=2"))
 
         ' Deleted in the grid, then saved on closing.
         f = New FormAlmacenes
         f.Show()
         DScomun.Tables("ALMACENES").Rows.Find(2).Delete()
         f.Close()
-        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM ALMACENES WHERE Id=2")))
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM ALMACENES WHERE Id=2")))
 
         ' A warehouse without a name is refused by the database: nothing is saved.
         f = New FormAlmacenes
         f.Show()
         DScomun.Tables("ALMACENES").Rows.Add(Nothing, Nothing)
         f.Close()
-        Assert.Equal(1L, CLng(Escalar("SELECT COUNT(*) FROM ALMACENES")))
+        Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM ALMACENES")))
     End Sub
 
     <Fact>
@@ -275,11 +265,11 @@ Public Class DocumentosAlmacenTests
         ' The code typed in CÓDIGO and Enter, then Aceptar: one more of the same article.
         GetType(FormDAlbaran).GetMethod("ObtenerArticuloPorCodigo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {"T6"})
         f.ButtonLineaAceptar.PerformClick()
-        Assert.Equal(1L, CLng(Escalar("SELECT COUNT(*) FROM D_ALBARANES_LINEAS")))
-        Assert.Equal(4.0, CDbl(Escalar("SELECT Cantidad FROM D_ALBARANES_LINEAS")))
-        Assert.Equal(8.0, CDbl(Escalar("SELECT Importe FROM D_ALBARANES_LINEAS")))
-        Assert.Equal(8.0, CDbl(Escalar("SELECT Total FROM D_ALBARANES")))
-        Assert.Equal(6.0, CDbl(Escalar("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+        Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM D_ALBARANES_LINEAS")))
+        Assert.Equal(4.0, CDbl(Sql("SELECT Cantidad FROM D_ALBARANES_LINEAS")))
+        Assert.Equal(8.0, CDbl(Sql("SELECT Importe FROM D_ALBARANES_LINEAS")))
+        Assert.Equal(8.0, CDbl(Sql("SELECT Total FROM D_ALBARANES")))
+        Assert.Equal(6.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
         f.Close()
     End Sub
 
@@ -297,7 +287,7 @@ Public Class DocumentosAlmacenTests
         Assert.Equal(80.0F.ToString("c"), f.LabelTotalImporte.Text)
         Respuesta = DialogResult.Yes
         f.ButtonBorrar.PerformClick()
-        Assert.Equal(0L, CLng(Escalar("SELECT COUNT(*) FROM D_PRESUPUESTOS")) + CLng(Escalar("SELECT COUNT(*) FROM D_PRESUPUESTOS_LINEAS")))
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM D_PRESUPUESTOS")) + CLng(Sql("SELECT COUNT(*) FROM D_PRESUPUESTOS_LINEAS")))
         Assert.Equal(0, f.DgvDocumentos.Rows.Count)
         f.Close()
 
@@ -392,14 +382,14 @@ Public Class DocumentosAlmacenTests
         f.ComboBoxFamilias.SelectedIndex = 1
         f.ButtonAceptar.PerformClick()
         Assert.True(f.SeGrabo)
-        Dim id As Integer = CInt(Escalar("SELECT Id FROM SUBFAMILIAS WHERE Descripcion='ESMALTES' AND IdFamilia=2"))
+        Dim id As Integer = CInt(Sql("SELECT Id FROM SUBFAMILIAS WHERE Descripcion='ESMALTES' AND IdFamilia=2"))
 
         Dim editar As New FormSubfamilia With {.SubfamiliaId = id, .SubfamiliaIdFamilia = 2, .SubfamiliaDescripcion = "ESMALTES"}
         editar.Show()
         Assert.Equal(2, CInt(editar.ComboBoxFamilias.SelectedValue))
         editar.TextBoxSubfamilia.Text = "ESMALTES AL AGUA"
         editar.ButtonAceptar.PerformClick()
-        Assert.Equal("ESMALTES AL AGUA", Escalar("SELECT Descripcion FROM SUBFAMILIAS WHERE Id=" & id))
+        Assert.Equal("ESMALTES AL AGUA", Sql("SELECT Descripcion FROM SUBFAMILIAS WHERE Id=" & id))
     End Sub
 
     <Fact>

@@ -67,4 +67,22 @@ Public Module Entorno
         Next
     End Sub
 
+    ''' <summary>
+    ''' One SQL statement through ClassBD, its values bound as @p0, @p1…: a SELECT gives its first value,
+    ''' an INSERT the new Id, any other statement the rows affected.
+    ''' </summary>
+    Public Function Sql(texto As String, ParamArray valores() As Object) As Object
+        Dim bd As New ClassBD With {.comandoSql = texto, .listaParametros = New Dictionary(Of String, Object)}
+        For i As Integer = 0 To valores.Length - 1
+            bd.listaParametros.Add("@p" & i, valores(i))
+        Next
+        If texto.StartsWith("SELECT") Then Return bd.EjecutarEscalar()
+        Return bd.EjecutarComando(texto.StartsWith("INSERT"))
+    End Function
+
+    ''' <summary>A statement that must change at least one row.</summary>
+    Public Sub Ejecutar(texto As String)
+        Assert.True(CInt(Sql(texto)) > 0, texto)
+    End Sub
+
 End Module

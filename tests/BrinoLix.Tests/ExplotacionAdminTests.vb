@@ -5,15 +5,6 @@
 ''' </summary>
 Public Class ExplotacionAdminTests
 
-    Private Function Sql(texto As String, ParamArray valores() As Object) As Object
-        Dim bd As New ClassBD With {.comandoSql = texto, .listaParametros = New Dictionary(Of String, Object)}
-        For i As Integer = 0 To valores.Length - 1
-            bd.listaParametros.Add("@p" & i, valores(i))
-        Next
-        If texto.StartsWith("SELECT") Then Return bd.EjecutarEscalar()
-        Return bd.EjecutarComando(texto.StartsWith("INSERT"))
-    End Function
-
     Private Function Cliente(nombre As String, nif As String) As Integer
         Return Sql("INSERT INTO CLIENTES (NombreRazon, Nif) VALUES (@p0, @p1)", nombre, nif)
     End Function

@@ -1,16 +1,6 @@
 ''' <summary>Facturas y anticipos a través de ClassFactura: grabar, modificar, borrar, numerar.</summary>
 Public Class FacturaTests
 
-    Private Function Valor(sql As String) As Object
-        Dim bd As New ClassBD With {.comandoSql = sql, .listaParametros = New Dictionary(Of String, Object)}
-        Return bd.EjecutarEscalar()
-    End Function
-
-    Private Sub Ejecutar(sql As String)
-        Dim bd As New ClassBD With {.comandoSql = sql, .listaParametros = New Dictionary(Of String, Object)}
-        Assert.True(bd.EjecutarComando() > 0, sql)
-    End Sub
-
     ''' <summary>
     ''' Base nueva con los artículos 11 y 12 (stock 10, con control) y el albarán 1 (sin facturar);
     ''' devuelve una factura de contado con 2 del artículo 11 a 10, 1 del 12 a 5, y 5 del 11 que vienen
@@ -42,13 +32,13 @@ Public Class FacturaTests
         Dim f As ClassFactura = FacturaPreparada()
         Assert.True(f.GrabarNuevoDocumento())
         Assert.Equal("F" & Format(Now, "yy") & "000001", f.entidad.NumDocumento)
-        Assert.Equal(30.25, CDbl(Valor("SELECT Total FROM D_FACTURAS WHERE Id=" & f.entidad.Id)), 2)
-        Assert.Equal(3, CInt(Valor("SELECT COUNT(*) FROM D_FACTURAS_LINEAS WHERE IdDocumento=" & f.entidad.Id)))
+        Assert.Equal(30.25, CDbl(Sql("SELECT Total FROM D_FACTURAS WHERE Id=" & f.entidad.Id)), 2)
+        Assert.Equal(3, CInt(Sql("SELECT COUNT(*) FROM D_FACTURAS_LINEAS WHERE IdDocumento=" & f.entidad.Id)))
         Assert.Equal(30.25, CDbl(f.ObtenerListaBasesImponibles(f.entidad.Id).Single.Subtotal), 2)
         ' La línea del albarán no mueve stock; el albarán queda facturado.
-        Assert.Equal(8, CInt(Valor("SELECT Stock FROM ALMACEN WHERE Id=11")))
-        Assert.Equal(9, CInt(Valor("SELECT Stock FROM ALMACEN WHERE Id=12")))
-        Assert.Equal(f.entidad.Id, CInt(Valor("SELECT IdFactura FROM D_ALBARANES WHERE Id=1")))
+        Assert.Equal(8, CInt(Sql("SELECT Stock FROM ALMACEN WHERE Id=11")))
+        Assert.Equal(9, CInt(Sql("SELECT Stock FROM ALMACEN WHERE Id=12")))
+        Assert.Equal(f.entidad.Id, CInt(Sql("SELECT IdFactura FROM D_ALBARANES WHERE Id=1")))
     End Sub
 
     <Fact>
@@ -61,9 +51,9 @@ Public Class FacturaTests
         Dim ahora As New ClassEntidadLinea With {.Id = fila("Id"), .IdArticulo = 11, .Codigo = "A", .Concepto = "ARTICULO", .Cantidad = 5, .PVP = 10, .Impuesto = 21}
         f.entidad.Total = 66.55F
         Assert.True(f.ActualizarLinea(ahora, antes))
-        Assert.Equal(5, CInt(Valor("SELECT Stock FROM ALMACEN WHERE Id=11")))
-        Assert.Equal(50.0, CDbl(Valor("SELECT Importe FROM D_FACTURAS_LINEAS WHERE Id=" & ahora.Id)), 2)
-        Assert.Equal(66.55, CDbl(Valor("SELECT Total FROM D_FACTURAS WHERE Id=" & f.entidad.Id)), 2)
+        Assert.Equal(5, CInt(Sql("SELECT Stock FROM ALMACEN WHERE Id=11")))
+        Assert.Equal(50.0, CDbl(Sql("SELECT Importe FROM D_FACTURAS_LINEAS WHERE Id=" & ahora.Id)), 2)
+        Assert.Equal(66.55, CDbl(Sql("SELECT Total FROM D_FACTURAS WHERE Id=" & f.entidad.Id)), 2)
     End Sub
 
     <Fact>
@@ -75,13 +65,13 @@ Public Class FacturaTests
         borrar.entidad.Id = f.entidad.Id
         Assert.True(borrar.EliminarDocumento())
         For Each tabla As String In {"D_FACTURAS", "D_FACTURAS_LINEAS", "D_IMPUESTOS_FACTURAS"}
-            Assert.Equal(0, CInt(Valor("SELECT COUNT(*) FROM " & tabla)))
+            Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM " & tabla)))
         Next
-        Assert.Equal(10, CInt(Valor("SELECT Stock FROM ALMACEN WHERE Id=11")))
-        Assert.Equal(10, CInt(Valor("SELECT Stock FROM ALMACEN WHERE Id=12")))
-        Assert.Equal(0, CInt(Valor("SELECT IdFactura FROM D_ALBARANES WHERE Id=1")))
+        Assert.Equal(10, CInt(Sql("SELECT Stock FROM ALMACEN WHERE Id=11")))
+        Assert.Equal(10, CInt(Sql("SELECT Stock FROM ALMACEN WHERE Id=12")))
+        Assert.Equal(0, CInt(Sql("SELECT IdFactura FROM D_ALBARANES WHERE Id=1")))
         ' Su número de factura vuelve al contador.
-        Assert.Equal("1", CStr(Valor("SELECT NumerosLibres FROM CONTADORES WHERE Documento='FACTURA'")))
+        Assert.Equal("1", CStr(Sql("SELECT NumerosLibres FROM CONTADORES WHERE Documento='FACTURA'")))
     End Sub
 
     <Fact>
@@ -101,7 +91,7 @@ Public Class FacturaTests
 
         ' Un número quitado vuelve al contador y es el siguiente en darse.
         Assert.True(f.ActualizarNumeroFactura("QUITAR"))
-        Assert.Equal("", CStr(Valor("SELECT NumFactura FROM D_FACTURAS WHERE Id=" & f.entidad.Id)))
+        Assert.Equal("", CStr(Sql("SELECT NumFactura FROM D_FACTURAS WHERE Id=" & f.entidad.Id)))
         Assert.True(f.ActualizarNumeroFactura("ASIGNAR"))
         Assert.Equal("00001/" & anyo, f.entidad.NumFactura)
     End Sub

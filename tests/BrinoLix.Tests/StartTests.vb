@@ -21,11 +21,6 @@ Public Class StartTests
         Assert.True(CargaUsuarios())
     End Sub
 
-    Private Function Escalar(sql As String) As Object
-        Dim bd As New ClassBD With {.comandoSql = sql}
-        Return bd.EjecutarEscalar()
-    End Function
-
     <Fact>
     Public Sub PrimeraEjecucionHastaQueHayClavePrimaria()
         Arrancar()
@@ -44,7 +39,7 @@ Public Class StartTests
         Assert.False(pConfiguracion.CargarPuesto())
         Assert.True(pConfiguracion.RegistrarEquipo())
         Assert.Equal(2, puestoId)
-        Assert.Equal(My.Computer.Name, Escalar("SELECT NombrePC FROM CONFI_HORIZONTAL WHERE Estacion=2"))
+        Assert.Equal(My.Computer.Name, Sql("SELECT NombrePC FROM CONFI_HORIZONTAL WHERE Estacion=2"))
     End Sub
 
     <Fact>
@@ -56,7 +51,7 @@ Public Class StartTests
         GetType(ModuleMain).GetMethod("GestionaSesion", Privado).Invoke(Nothing, Nothing)
         Assert.Contains(Mensajes, Function(m) m.Contains("no hay equipo informático asociado al programa que haga de servidor"))
         Assert.True(puestoSoyElServidor)
-        Assert.Equal(1L, CLng(Escalar("SELECT COUNT(*) FROM CONFI_HORIZONTAL WHERE Estacion=1 AND Servidor=1 AND SesionIniciada=1")))
+        Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM CONFI_HORIZONTAL WHERE Estacion=1 AND Servidor=1 AND SesionIniciada=1")))
     End Sub
 
     <Fact>
@@ -108,7 +103,7 @@ Public Class StartTests
         Dim f As New FormCambiaClave
         Assert.False(f.CambiarClave("mala", "nueva1", "nueva1"))
         Assert.False(f.CambiarClave("clave1", "nueva1", "nueva2"))
-        Assert.Equal("clave1", Escalar("SELECT Clave FROM OPERARIOS WHERE Id=1"))
+        Assert.Equal("clave1", Sql("SELECT Clave FROM OPERARIOS WHERE Id=1"))
         Assert.True(f.CambiarClave("clave1", "nueva1", "nueva1"))
         Assert.Null(FormClave.ComprobarClave(1, "clave1"))
         Assert.NotNull(FormClave.ComprobarClave(1, "nueva1"))
