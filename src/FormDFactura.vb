@@ -249,9 +249,19 @@ Public Class FormDFactura
     End Sub
 
     Private Sub ButtonLineaAlmacen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonLineaAlmacen.Click
+        BuscarEnAlmacen("", True)
+    End Sub
+
+    ''' <summary>
+    ''' Rellena la línea con el artículo elegido en el almacén, al precio del tipo de PVP del cliente.
+    ''' Desde el botón Almacén un precio 0 toma el PVP1; desde el concepto se queda en 0, como en
+    ''' FormDAlbaran.
+    ''' </summary>
+    Private Sub BuscarEnAlmacen(ByVal cadena As String, ByVal respaldoPVP1 As Boolean)
         Me.Cursor = Cursors.WaitCursor
         Dim formListado As New FormAlmacen
         formListado.quienLlama = "VENTAS"
+        formListado.cadenaBusqueda = cadena
         formListado.modoCaptura = True
         formListado.ShowDialog()
 
@@ -262,18 +272,8 @@ Public Class FormDFactura
                 .Concepto = CStr(formListado.RegistroSeleccionado.Cells("Descripcion").Value)
                 .Cantidad = formListado.cantidad
                 .PC = CSng(formListado.RegistroSeleccionado.Cells("PC").Value)
-
-                Select Case Me.clienteTipoPVP
-                    Case 1
-                        .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP1").Value)
-                    Case 2
-                        .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP2").Value)
-                    Case 3
-                        .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP3").Value)
-                    Case 4
-                        .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP4").Value)
-                End Select
-                If .PVP = 0 Then .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP1").Value)
+                If clienteTipoPVP >= 1 And clienteTipoPVP <= 4 Then .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP" & clienteTipoPVP).Value)
+                If respaldoPVP1 AndAlso .PVP = 0 Then .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP1").Value)
                 .Impuesto = CSng(formListado.RegistroSeleccionado.Cells("IgicVenta").Value)
                 .ControlStock = CBool(formListado.RegistroSeleccionado.Cells("ControlStock").Value)
                 .Stock = CInt(formListado.RegistroSeleccionado.Cells("Stock").Value)
@@ -1554,54 +1554,7 @@ Public Class FormDFactura
     Private Sub TextBoxConcepto_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles TextBoxConcepto.KeyUp
         Dim lita As String = CType(sender, TextBox).Text.Trim
         If e.KeyCode = Keys.Enter AndAlso (lita.Length > 0 And cLinea.IdArticulo = 0) Then
-            Me.Cursor = Cursors.WaitCursor
-
-            Dim formListado As New FormAlmacen
-            formListado.quienLlama = "VENTAS"
-            formListado.cadenaBusqueda = lita
-            formListado.modoCaptura = True
-            formListado.ShowDialog()
-
-            If Not formListado.RegistroSeleccionado Is Nothing Then
-                With cLinea
-                    .IdArticulo = CInt(formListado.RegistroSeleccionado.Cells("Id").Value)
-                    .Codigo = CStr(formListado.RegistroSeleccionado.Cells("Codigo").Value)
-                    .Concepto = CStr(formListado.RegistroSeleccionado.Cells("Descripcion").Value)
-                    .Cantidad = formListado.cantidad
-                    .PC = CSng(formListado.RegistroSeleccionado.Cells("PC").Value)
-
-                    Select Case Me.clienteTipoPVP
-                        Case 1
-                            .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP1").Value)
-                        Case 2
-                            .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP2").Value)
-                        Case 3
-                            .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP3").Value)
-                        Case 4
-                            .PVP = CSng(formListado.RegistroSeleccionado.Cells("PVP4").Value)
-                    End Select
-                    .Impuesto = CSng(formListado.RegistroSeleccionado.Cells("IgicVenta").Value)
-                    .ControlStock = CBool(formListado.RegistroSeleccionado.Cells("ControlStock").Value)
-                    .Stock = CInt(formListado.RegistroSeleccionado.Cells("Stock").Value)
-                    .StockMinimo = CInt(formListado.RegistroSeleccionado.Cells("StockMinimo").Value)
-                End With
-
-                Me.TextBoxCodigo.Text = cLinea.Codigo
-                Me.TextBoxConcepto.Text = cLinea.Concepto
-                Me.TextBoxCantidad.Tag = cLinea.Cantidad
-                Me.TextBoxCantidad.Text = cLinea.Cantidad
-                Me.TextBoxPVP.Tag = cLinea.PVP
-                Me.TextBoxPVP.Text = cLinea.PVP.ToString
-                Me.TextBoxDto.Tag = 0
-                Me.TextBoxDto.Text = "0"
-                Me.ComboBoxImpuesto.SelectedItem = cLinea.Impuesto
-                PresentaImporteLinea()
-
-                Me.ButtonLineaAceptar.Focus()
-            End If
-
-            formListado.Dispose()
-            Me.Cursor = Cursors.Default
+            BuscarEnAlmacen(lita, False)
         End If
     End Sub
 
