@@ -50,12 +50,19 @@ Public Class ClassFactura
         Return CerrarConexion(True, ok) AndAlso ok
     End Function
 
-    Private Function ComandoConTransaccion(ByVal sql As String, ParamArray valores() As Object) As Integer
+    ''' <summary>
+    ''' Deja sql en comandoSql con los valores como @p0, @p1...
+    ''' </summary>
+    Private Sub PrepararComando(ByVal sql As String, ByVal valores() As Object)
         comandoSql = sql
         listaParametros = New Dictionary(Of String, Object)
         For i As Integer = 0 To valores.Length - 1
             listaParametros.Add("@p" & i, valores(i))
         Next
+    End Sub
+
+    Private Function ComandoConTransaccion(ByVal sql As String, ParamArray valores() As Object) As Integer
+        PrepararComando(sql, valores)
         Return EjecutarComandoConTrasaccion(False, False, True, False, False, "")
     End Function
 
@@ -219,11 +226,7 @@ Public Class ClassFactura
     End Function
 
     Private Function ActualizarCabecera(ByVal campos As String, ParamArray valores() As Object) As Boolean
-        comandoSql = String.Format("UPDATE D_FACTURAS SET {0} WHERE Id=@pId", campos)
-        listaParametros = New Dictionary(Of String, Object)
-        For i As Integer = 0 To valores.Length - 1
-            listaParametros.Add("@p" & i, valores(i))
-        Next
+        PrepararComando(String.Format("UPDATE D_FACTURAS SET {0} WHERE Id=@pId", campos), valores)
         listaParametros.Add("@pId", entidad.Id)
         Return EjecutarComando(False, "") > 0
     End Function
@@ -374,7 +377,7 @@ Public Class ClassFactura
     ''' Borra la factura: libera su número, devuelve el stock de sus líneas (no el de las de albarán,
     ''' cuyo albarán vuelve a quedar sin facturar), borra sus bases, sus cobros, sus apuntes de anticipo
     ''' (corrigiendo el saldo del cliente) y el bono o la tarjeta regalo que se vendió con ella. Lo
-''' pagado con tarjeta regalo vuelve a su saldo.
+    ''' pagado con tarjeta regalo vuelve a su saldo.
     ''' </summary>
     Public Function EliminarDocumento() As Boolean
         If Not ObtenerDocumento() Then Return False
