@@ -102,6 +102,10 @@ Public Class PresupuestoImpresionTests
         doc.PrinterSettings.PrintToFile = True
         doc.PrinterSettings.PrintFileName = ps
         AddHandler doc.PrintPage, Sub(s, e) e.HasMorePages = imp.ImprimirFacturaA4(e.Graphics)
+        ' libgdiplus is not thread-safe: a font of the grid above, deleted by the finalizer thread while the page is
+        ' drawn, crashes mono (seen in a core dump); it is finalized first.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         doc.Print()
         Dim gs As Process = Process.Start(New ProcessStartInfo("gs", "-q -dNOPAUSE -dBATCH -sDEVICE=txtwrite -sOutputFile=- " & ps) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim texto As String = gs.StandardOutput.ReadToEnd()
