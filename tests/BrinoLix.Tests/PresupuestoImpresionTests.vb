@@ -102,7 +102,7 @@ Public Class PresupuestoImpresionTests
         doc.PrinterSettings.PrintToFile = True
         doc.PrinterSettings.PrintFileName = ps
         AddHandler doc.PrintPage, Sub(s, e) e.HasMorePages = imp.ImprimirFacturaA4(e.Graphics)
-        ' libgdiplus is not thread-safe: a font of the grid above, deleted by the finalizer thread while the page is
+        ' libgdiplus is not thread-safe: a font left over (most likely the grid's above), deleted by the finalizer thread while the page is
         ' drawn, crashes mono (seen in a core dump); it is finalized first.
         GC.Collect()
         GC.WaitForPendingFinalizers()
