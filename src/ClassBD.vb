@@ -20,7 +20,7 @@ Public Class ClassBD
     Private transaccion As DbTransaction = Nothing
 
     ''' <summary>El proveedor "System.Data.OleDb", salvo que el ajuste ProveedorBD del archivo de configuración nombre otro.</summary>
-    Private Shared ReadOnly Property Factoria As DbProviderFactory
+    Protected Shared ReadOnly Property Factoria As DbProviderFactory
         Get
             Dim proveedor As String = System.Configuration.ConfigurationManager.AppSettings("ProveedorBD")
             Return DbProviderFactories.GetFactory(If(String.IsNullOrEmpty(proveedor), "System.Data.OleDb", proveedor))

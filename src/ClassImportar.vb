@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 Public Class ClassImportar
     Inherits Brinolix.ClassBD
 
@@ -41,12 +39,14 @@ Public Class ClassImportar
                 Return Nothing
             End If
             Dim connStr As String = String.Format("Provider = Microsoft.ACE.OLEDB.12.0; Data Source = {0}; Extended Properties = 'Excel 12.0;'", nombreArchivo)
-            Dim cnxnExcel As OleDbConnection = New OleDbConnection(connStr)
+            Dim cnxnExcel As DbConnection = Factoria.CreateConnection()
+            cnxnExcel.ConnectionString = connStr
             cnxnExcel.Open()
             ' The "$" suffix addresses the whole worksheet through the ACE provider. The name was
             ' checked above, so an unknown sheet returns Nothing instead of failing here.
-            Dim cmd As OleDbCommand = New OleDbCommand(String.Format("SELECT * FROM [{0}$]", nombreHoja), cnxnExcel)
-            Dim da As OleDbDataAdapter = New OleDbDataAdapter()
+            Dim cmd As DbCommand = cnxnExcel.CreateCommand()
+            cmd.CommandText = String.Format("SELECT * FROM [{0}$]", nombreHoja)
+            Dim da As DbDataAdapter = Factoria.CreateDataAdapter()
             da.SelectCommand = cmd
             Dim ds As DataSet = New DataSet()
             da.Fill(ds)

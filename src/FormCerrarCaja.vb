@@ -419,7 +419,7 @@ Public Class FormCerrarCaja
         L &= lineaGuiones & vbCrLf
 
         datoTitulo = "FONDO INICIAL EFECTIVO: "
-        datoCantidad = FormatNumber(gTPVFondo, gNumDecimales)
+        datoCantidad = LabelEfectivoFondo.Text
         L &= datoTitulo & Space(anchoCaracteres - datoTitulo.Length - datoCantidad.Length) & datoCantidad & vbCrLf
 
         datoTitulo = "FONDO FINAL EFECTIVO: "

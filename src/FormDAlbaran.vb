@@ -1490,7 +1490,7 @@ Public Class FormDAlbaran
             Exit Sub
         End If
 
-        If gExigirTitular Then
+        If gExigirTitular AndAlso cAlbaran.entidad.IdCliente <= 1 Then
             Mensajin("FALTA EL TITULAR DEL DOCUMENTO", True)
             Me.Cursor = Cursors.Default
             Exit Sub

@@ -1572,8 +1572,8 @@ Public Class FormDCompra
             Exit Sub
         End If
 
-        ' While gExigirTitular is True, the save stops here whatever supplier is selected.
-        If gExigirTitular Then
+        ' While gExigirTitular is True, the save stops here when no supplier or CONTADO (Id 0 or 1) is selected.
+        If gExigirTitular AndAlso cCompra.entidad.IdProveedor <= 1 Then
             Mensajin("FALTA EL TITULAR DEL DOCUMENTO")
             Me.Cursor = Cursors.Default
             Exit Sub

@@ -3,7 +3,10 @@
 ' own System.Data.OleDb first, with no OLE DB behind it, and no config can replace it). Its connection opens the
 ' file named by Data Source as a SQLite database through Mono.Data.Sqlite; its command rewrites the Access SQL
 ' that the program sends and SQLite lacks, and binds parameters by position as OLE DB does; its reader gives the
-' columns the .NET types the Access provider gives; LIKE folds case as Access does.
+' columns the .NET types the Access provider gives; LIKE folds case as Access does. A connection string that names
+' an Excel workbook (Extended Properties = 'Excel ...', as ClassImportar opens one) opens that workbook, read with
+' ExcelDataReader, as a database in memory with each sheet a table named <sheet>$: its first row gives the column
+' names (as ACE does by default), the other rows the values, so the given SELECT runs unchanged.
 
 Public NotInheritable Class AccessFactory
     Inherits DbProviderFactory
@@ -87,9 +90,58 @@ Public Class AccessConnection
     Public Overrides Sub Open()
         Dim ruta As String = Archivo()
         If Not IO.File.Exists(ruta) Then Throw New IO.FileNotFoundException(String.Format("Could not find file '{0}'.", ruta), ruta)
-        Interna = New SqliteConnection(New SqliteConnectionStringBuilder() With {.DataSource = ruta}.ConnectionString)
+        Dim partes As New DbConnectionStringBuilder() With {.ConnectionString = cadena}
+        Dim propiedades As Object = Nothing
+        Dim libro As Boolean = partes.TryGetValue("Extended Properties", propiedades) AndAlso CStr(propiedades).Trim().StartsWith("Excel", StringComparison.OrdinalIgnoreCase)
+        Interna = New SqliteConnection(New SqliteConnectionStringBuilder() With {.DataSource = If(libro, ":memory:", ruta)}.ConnectionString)
         Interna.Open()
+        If libro Then CargarLibro(ruta)
     End Sub
+
+    ' Each sheet of the workbook as the table <sheet>$: columns named by its first row (F1, F2... where that is empty),
+    ' DOUBLE where every value is a number, DATETIME where every value is a date, else TEXT.
+    Private Sub CargarLibro(ruta As String)
+        Using s As IO.FileStream = IO.File.Open(ruta, IO.FileMode.Open, IO.FileAccess.Read), lector As IExcelDataReader = ExcelReaderFactory.CreateReader(s)
+            Do
+                Dim filas As New List(Of Object())
+                Do While lector.Read()
+                    Dim fila(lector.FieldCount - 1) As Object
+                    lector.GetValues(fila)
+                    filas.Add(fila)
+                Loop
+                If filas.Count = 0 Then Continue Do
+                Dim columnas As New List(Of String)
+                Dim tipos As New List(Of String)
+                For i As Integer = 0 To filas(0).Length - 1
+                    Dim nombre As String = Convert.ToString(filas(0)(i)).Trim()
+                    columnas.Add(Identificador(If(nombre = "", "F" & (i + 1), nombre)))
+                    Dim columna As Integer = i
+                    Dim valores = filas.Skip(1).Select(Function(f) f(columna)).Where(Function(v) v IsNot Nothing AndAlso Not TypeOf v Is DBNull).ToList()
+                    tipos.Add(If(valores.Count = 0, "TEXT", If(valores.All(Function(v) TypeOf v Is Double), "DOUBLE", If(valores.All(Function(v) TypeOf v Is Date), "DATETIME", "TEXT"))))
+                Next
+                Dim tabla As String = Identificador(lector.Name & "$")
+                Using c As SqliteCommand = Interna.CreateCommand()
+                    c.CommandText = "CREATE TABLE " & tabla & " (" & String.Join(", ", columnas.Select(Function(n, i) n & " " & tipos(i))) & ")"
+                    c.ExecuteNonQuery()
+                    c.CommandText = "INSERT INTO " & tabla & " VALUES (" & String.Join(", ", columnas.Select(Function(n, i) "@v" & i)) & ")"
+                    For Each fila As Object() In filas.Skip(1)
+                        c.Parameters.Clear()
+                        For i As Integer = 0 To columnas.Count - 1
+                            Dim v As Object = If(fila(i), DBNull.Value)
+                            If TypeOf v Is Date Then v = CDate(v).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
+                            If tipos(i) = "TEXT" AndAlso Not TypeOf v Is DBNull Then v = Convert.ToString(v)
+                            c.Parameters.Add(New SqliteParameter("@v" & i, v))
+                        Next
+                        c.ExecuteNonQuery()
+                    Next
+                End Using
+            Loop While lector.NextResult()
+        End Using
+    End Sub
+
+    Private Shared Function Identificador(nombre As String) As String
+        Return """" & nombre.Replace("""", """""") & """"
+    End Function
 
     Public Overrides Sub Close()
         If Interna IsNot Nothing Then Interna.Dispose()

@@ -120,6 +120,32 @@ Public Class AlmacenCajaBonosTests
     End Sub
 
     <Fact>
+    Public Sub ElTicketDelCierreLlevaElFondoConElQueEmpezoLaCaja()
+        NuevaBase()
+        Dim factura As Integer = Sql("INSERT INTO D_FACTURAS (NumDocumento, Cliente) VALUES (@p0, @p1)", "F26000001", "CONTADO")
+        Sql("INSERT INTO MOVIMIENTOS (TipoDoc, IdDocumento, IdCierre, IdTPV, IdForma, Importe, Fecha) VALUES ('F', @p0, 0, 1, 1, 40, @p1)", factura, Now)
+        dicFormas = New Dictionary(Of Integer, String) From {{1, "EFECTIVO"}}
+        dicUsuariosAcceso = New Dictionary(Of Integer, String) From {{1, "ADMIN"}}
+        gTPVFondo = 5
+        Dim f As New FormCerrarCaja
+        f.Show()
+        Application.DoEvents()
+        f.TextBoxFondo.Text = "10"
+        f.ButtonCalcularSaldo.PerformClick()
+        Respuesta = DialogResult.Yes
+        f.ButtonCerrarCaja.PerformClick()
+        Assert.Equal(10.0F, gTPVFondo)
+        ' IMPRIMIR builds the ticket's text; the printing itself is cancelled.
+        AddHandler f.PDcierreCaja.BeginPrint, Sub(s, e) e.Cancel = True
+        f.ButtonImprimir.PerformClick()
+        Dim ticket As String = CStr(GetType(FormCerrarCaja).GetField("L", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+        Assert.Matches("FONDO INICIAL EFECTIVO: +5,00\r\n", ticket)
+        Assert.Matches("FONDO FINAL EFECTIVO: +10,00\r\n", ticket)
+        f.Close()
+        gTPVFondo = 0
+    End Sub
+
+    <Fact>
     Public Sub ListadoDeCierresEntreFechasYVistoBueno()
         NuevaBase()
         Dim cierre As String = "INSERT INTO CIERRES (Numero, Fecha, IdTPV) VALUES (@p0, @p1, 1)"

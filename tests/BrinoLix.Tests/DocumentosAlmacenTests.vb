@@ -274,6 +274,35 @@ Public Class DocumentosAlmacenTests
     End Sub
 
     <Fact>
+    Public Sub ConExigirTitularSeGrabaElAlbaranDeUnClienteYNoElDeContado()
+        NuevaBase()
+        Dim idArticulo As Integer = NuevoArticulo("T6", 1, 10)
+        Dim idCliente As Integer = Sql("INSERT INTO CLIENTES (NombreRazon) VALUES (@p0)", "ANA GARCIA LOPEZ")
+        Dim bd As New ClassBD With {.comandoSql = "SELECT * FROM D_ALBARANES_LINEAS WHERE Id=0"}
+        bd.EjecutarConsulta("COMUN", "LINEAS_ALBARAN")      ' as Main leaves it
+        dicUsuariosAcceso = New Dictionary(Of Integer, String) From {{1, "ADMIN"}}
+        lisImpuestos = New List(Of Single)
+        DemoFinalizada = False      ' within the trial, as Proteccion leaves it
+        gExigirTitular = True
+        Dim avisos As New List(Of String)
+        For Each titular As Integer In {idCliente, 1}
+            Dim f As New FormDAlbaran
+            f.cAlbaran.entidad.IdCliente = titular
+            f.Show()
+            Application.DoEvents()
+            GetType(FormDAlbaran).GetMethod("ObtenerArticuloPorCodigo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {"T6"})
+            f.ButtonLineaAceptar.PerformClick()
+            f.ButtonGrabar.PerformClick()
+            avisos.Add(f.LabelMensajin.Text)
+            f.Close()
+        Next
+        gExigirTitular = False
+        Assert.Equal(idCliente, CInt(Sql("SELECT IdCliente FROM D_ALBARANES")))
+        Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM D_ALBARANES")))
+        Assert.Equal("FALTA EL TITULAR DEL DOCUMENTO", avisos(1))
+    End Sub
+
+    <Fact>
     Public Sub ConsultaDePresupuestosBorraUnoYLaDeFacturasSumaLoPendiente()
         NuevaBase()
         Dim hoy As String = Today.ToString("yyyy-MM-dd") & " 00:00:00"

@@ -42,10 +42,17 @@ Public Class InfraTests
     End Sub
 
     <Fact>
-    Public Sub ImportarListaLasHojasDelLibro()
+    Public Sub ImportarListaLasHojasDelLibroYLeeLaElegida()
         NuevaBase()
-        Dim hojas As List(Of String) = New ClassImportar().SeleccionarExcel(Path.Combine(Raiz, "tests", "BrinoLix.Tests", "almacen.xlsx"))
+        Dim libro As String = Path.Combine(Raiz, "tests", "BrinoLix.Tests", "almacen.xlsx")
+        Dim hojas As List(Of String) = New ClassImportar().SeleccionarExcel(libro)
         Assert.Equal(New String() {"Articulos", "Proveedores"}, hojas)
+        ' The sheet through the Access engine: its first row names the columns, the others are the rows.
+        Dim hoja As DataTable = New ClassImportar().ObtenerDatosExcel(libro, "Articulos")
+        Assert.Equal(New String() {"Referencia", "Descripcion", "Precio"}, hoja.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal(2, hoja.Rows.Count)
+        Assert.Equal(New Object() {"A002", "Tuerca", "0,10"}, hoja.Rows(1).ItemArray)
+        Assert.Null(New ClassImportar().ObtenerDatosExcel(libro, "Clientes"))
     End Sub
 
 End Class
