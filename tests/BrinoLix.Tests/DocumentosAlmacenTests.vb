@@ -276,7 +276,7 @@ Public Class DocumentosAlmacenTests
     <Fact>
     Public Sub ConExigirTitularSeGrabaElAlbaranDeUnClienteYNoElDeContado()
         NuevaBase()
-        Dim idArticulo As Integer = NuevoArticulo("T6", 1, 10)
+        NuevoArticulo("T6", 1, 10)
         Dim idCliente As Integer = Sql("INSERT INTO CLIENTES (NombreRazon) VALUES (@p0)", "ANA GARCIA LOPEZ")
         Dim bd As New ClassBD With {.comandoSql = "SELECT * FROM D_ALBARANES_LINEAS WHERE Id=0"}
         bd.EjecutarConsulta("COMUN", "LINEAS_ALBARAN")      ' as Main leaves it
