@@ -208,7 +208,7 @@ Public Class ClaseSetup
             Dim Respuesta As String = ""
             Dim rowBuscado As DataRow
             If enAppVinculada Then
-                rowBuscado = _tablaConfi_vertical.Rows.Find(clave)
+                rowBuscado = _tablaConfi_vertical_vinculada.Rows.Find(clave)
             Else
                 rowBuscado = _tablaConfi_vertical.Rows.Find(clave)
             End If
@@ -309,6 +309,7 @@ Public Class ClaseSetup
                         rowNueva("COMENTARIO") = ""
                         rowNueva("TIPO") = Tipo
                         rowNueva("POR_DEFECTO") = ValorPorDefecto
+                        _tablaConfi_vertical.Rows.Add(rowNueva)
                         Respuesta = True
                     End If
                 End If
