@@ -761,9 +761,9 @@ Public Class ClassAlbaran
 
                 'actualizar el total en D_ALBARANES
                 If isOK = True Then
-                    ' The header is rewritten only when a field affecting Importe changed.
-                    ' Otherwise the line edit alone is closed as a success.
-                    If actualizaTotalLinea = True Then
+                    ' The header is rewritten only when a field affecting Importe or the concept
+                    ' changed. Otherwise the line edit alone is closed as a success.
+                    If actualizaTotalLinea = True Or cambioConcepto = True Then
                         listaParametros = New Dictionary(Of String, Object)
                         comandoSql = "UPDATE D_ALBARANES SET Total=@pTotal"
                         listaParametros.Add("@pTotal", entidad.Total)
@@ -1007,7 +1007,7 @@ Public Class ClassAlbaran
                 listaParametros.Add("@pIdDocumento", entidad.Id)
 
                 respComando = EjecutarComandoConTrasaccion(False, False, True, False, False, "")
-                If respComando <= 0 Then
+                If respComando < 0 Or (respComando = 0 And entidad.LineasDocumento.Rows.Count > 0) Then
                     isTransOK = False
                 End If
             End If
