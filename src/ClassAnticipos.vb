@@ -90,6 +90,7 @@ Public Class ClassAnticipos
 
         Catch ex As Exception
             SalvarError("ClassAnticipos->InsertarAsientoRegularización" & vbNewLine & comandoSql & vbNewLine & ex.Message)
+            realizarCommit = False
         End Try
 
         ' Runs whether or not the Try failed. A failure to close turns the result into False.
