@@ -310,7 +310,7 @@ Public Class ClassCompra
 
         If controlStock Then
             pcAnterior = drRegistro("PC")
-            stockAnterior = CInt(drRegistro("Stock"))
+            stockAnterior = CSng(drRegistro("Stock"))
             impuestoAnterior = drRegistro("IgicCompra")
         End If
 
@@ -421,7 +421,7 @@ Public Class ClassCompra
             'Actualizar el stock----------------------------------  
 
             If linea.Cantidad <> 0 And linea.IdArticulo > 0 Then
-                If Not ActualizaStockConConexion(linea.IdArticulo, linea.Cantidad, linea.PC) Then
+                If Not ActualizaStockConConexion(linea.IdArticulo, linea.Cantidad * -1, Math.Round(linea.PC - (linea.PC * linea.Descuento / 100), gNumDecimales)) Then
                     CerrarConexion(True, operacion)
                     Return exito
                 End If
@@ -875,7 +875,7 @@ Public Class ClassCompra
                     If modificarIdArticulo Then 'El artículo enlazado ha sido modificado
                         'Se retira el stock anterior 
                         If cLineaOld.Cantidad <> 0 And cLineaOld.IdArticulo > 0 Then
-                            If Not ActualizaStockConConexion(cLineaOld.IdArticulo, cLineaOld.Cantidad, cLineaOld.PC) Then
+                            If Not ActualizaStockConConexion(cLineaOld.IdArticulo, cLineaOld.Cantidad * -1, Math.Round(cLineaOld.PC - (cLineaOld.PC * cLineaOld.Descuento / 100), gNumDecimales)) Then
                                 exito = False
 
                             End If
@@ -972,6 +972,19 @@ Public Class ClassCompra
                                     Exit For
                                 End If
                             Next
+                        End If
+                    ElseIf modificarConcepto Then
+                        ComandoSql = "UPDATE D_COMPRAS SET Concepto=@pConcepto WHERE Id=@pId"
+                        listaParametros = New Dictionary(Of String, Object)
+                        listaParametros.Add("@pConcepto", entidad.Concepto)
+                        listaParametros.Add("@pId", entidad.Id)
+
+                        respComando = EjecutarComandoConTrasaccion(False, False, True, False, False, "")
+
+                        If respComando > 0 Then
+                            operacion = True
+                        Else
+                            exito = False
                         End If
                     Else
                         ' With no change affecting totals, the line update alone is committed.
@@ -1182,6 +1195,7 @@ Public Class ClassCompra
                 impuesto = linea("Impuesto")
                 importe = linea("Importe")
                 pc = linea("PC")
+                pc = Math.Round(pc - (pc * CSng(linea("Descuento")) / 100), gNumDecimales)
 
                 ' Lines with a negative IdArticulo match neither case.
                 Select Case idArticulo
@@ -1223,9 +1237,9 @@ Public Class ClassCompra
 
                 respComando = EjecutarComandoConTrasaccion(False, False, True, False, False, "")
 
-                ' A delete that removes no lines counts as failure. A document with no stored
-                ' lines therefore cannot be deleted here.
-                If respComando <= 0 Then
+                ' Only a failed delete counts as failure, so a document whose lines were all
+                ' removed can still be deleted.
+                If respComando < 0 Then
                     operacion = False
                 End If
             End If
