@@ -208,6 +208,7 @@ Public Class ClassImpresion
         Static sumaImportes As Single = 0
         Static p As Integer = 0
         Static transportar As Boolean = False
+        Static sumadoMO As Boolean = False
         Dim lineas As String = ""
         Dim lineaActual As Integer = 0
         Dim xEntera As Integer = 0
@@ -337,7 +338,10 @@ Public Class ClassImpresion
                 '---------APAÑO PARA GESMECANIC: LA LÍNEA DE MANO DE OBRA (MO) SE IMPRIME APARTE AL PIE
                 If UCase(NombreAppVinculada) = "GESMECANIC" And transportarAux = False AndAlso UCase(CStr(Rw("Codigo"))) = "MO" Then
                     filaMO = Rw
-                    sumaImportes += CSng(Math.Round(CSng(Rw("importe")), gNumDecimales))
+                    If sumadoMO = False Then
+                        sumaImportes += CSng(Math.Round(CSng(Rw("importe")), gNumDecimales))
+                        sumadoMO = True
+                    End If
                 Else
                     tamPagAux += 1
                     If tamPagAux > tamPag Then
@@ -393,6 +397,7 @@ Public Class ClassImpresion
                                     yEntero += AnchoMaxDatosEmpresa
                                     Dim lineasArea As Integer = 0
                                     Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
+                                    lineaBrush.Dispose()
                                     tamLinea = L.MeasureString(lineas, Fuente10)
                                     anchoLinea = CInt(tamLinea.Width)
                                     If anchoLinea > limiteAnchoLinea Then
@@ -403,14 +408,14 @@ Public Class ClassImpresion
                                     End If
                                     Dim yEnteroTMP As Integer = yEntero + (AnchoMaxDatosEmpresa * lineasArea)
                                     ' If the paragraph and its estimated wraps pass the limit, the
-                                    ' position is kept for the next page. tamPag is set two rows
+                                    ' position is kept for the next page. tamPag is set one row
                                     ' back from the current one. For example, overflow in the 5th
-                                    ' counted row gives tamPag = 3, so the next page starts from
-                                    ' row 4.
+                                    ' counted row gives tamPag = 4, so the next page resumes
+                                    ' row 5.
                                     If yEnteroTMP > (desY + lineaFinal) Then
                                         p = Lin
                                         transportar = True
-                                        tamPag = tamPagAux - 2
+                                        tamPag = tamPagAux - 1
                                         transportarAux = True
                                         Exit For
                                     End If
@@ -464,6 +469,7 @@ Public Class ClassImpresion
                         yEntero += AnchoMaxDatosEmpresa
                         Dim lineasArea As Integer = 0
                         Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
+                        lineaBrush.Dispose()
                         tamLinea = L.MeasureString(lineas, Fuente10)
                         anchoLinea = CInt(tamLinea.Width)
                         If anchoLinea > limiteAnchoLinea Then
@@ -492,6 +498,13 @@ Public Class ClassImpresion
                 yEntero += AnchoMaxDatosEmpresa
             End If
         End If
+        If UCase(NombreAppVinculada) = "GESMECANIC" And transportarAux = False AndAlso filaMO Is Nothing Then
+            For Each Rw As DataRow In entidad.Lineas.Rows
+                If UCase(CStr(Rw("Codigo"))) = "MO" Then
+                    filaMO = Rw
+                End If
+            Next
+        End If
         ' The MO box uses absolute page coordinates (238 to 245 mm), not desY. Only the text X
         ' follows desX.
         If UCase(NombreAppVinculada) = "GESMECANIC" And transportarAux = False AndAlso Not filaMO Is Nothing Then
@@ -499,6 +512,7 @@ Public Class ClassImpresion
             Dim cuadro2 As Rectangle = New Rectangle(13, 238, 188, 7)
             Dim linea As Pen = New Pen(Color.Black, 0.4F)
             L.DrawRectangle(linea, cuadro2)
+            linea.Dispose()
             '-------------
             lineas = CStr(filaMO("Concepto"))
             L.DrawString(lineas, Fuente10, Brushes.Black, desX + 7, yFijoMO)
@@ -541,6 +555,7 @@ Public Class ClassImpresion
                     yEntero += AnchoMaxDatosEmpresa
                     Dim lineasArea As Integer = 0
                     Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
+                    lineaBrush.Dispose()
                     tamLinea = L.MeasureString(lineas, Fuente10)
                     anchoLinea = CInt(tamLinea.Width)
                     If anchoLinea > limiteAnchoLinea Then
@@ -617,6 +632,7 @@ Public Class ClassImpresion
                     L.DrawString(lineas, fue, Brushes.White, desX + 7, desY + yFijoFechaFactura)
 
                 End If
+                fue.Dispose()
             End If
             If sinPrecios = False Then
                 tamLinea = L.MeasureString("A", Fuente10)
@@ -682,6 +698,7 @@ Public Class ClassImpresion
             sumaImportes = 0
             p = 0
             transportar = False
+            sumadoMO = False
             ImprimirFacturaA4 = False
         End If
 
@@ -729,6 +746,7 @@ Public Class ClassImpresion
                 Dim linea1 As New Pen(Color.LightGray, 0.5F)
                 linea1.DashStyle = Drawing2D.DashStyle.Dash
                 L.DrawLine(linea1, 0, 145, 220, 145)
+                linea1.Dispose()
             End If
             L.DrawImage(My.Resources.DocumentoA5, New Point(desX, desY))
             If sinLogo = False Then
@@ -915,6 +933,7 @@ Public Class ClassImpresion
                                     yEntero += AnchoMaxDatosEmpresa
                                     Dim lineasArea As Integer = 0
                                     Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
+                                    lineaBrush.Dispose()
                                     tamLinea = L.MeasureString(lineas, Fuente10)
                                     anchoLinea = CInt(tamLinea.Width)
                                     If anchoLinea > limiteAnchoLinea Then
@@ -922,18 +941,18 @@ Public Class ClassImpresion
                                     End If
                                     ' Overflow is checked against desY + lineaFinalA5, so each
                                     ' half is limited to its own area.
-                                    Dim yEnteroTMP As Integer = yEntero + lineasArea
-                                    If yEnteroTMP > (desY + lineaFinalA5) Then
+                                    Dim yEnteroTMP As Integer = yEntero + (AnchoMaxDatosEmpresa * lineasArea)
+                                    If yEnteroTMP > (desY + lineaFinalA5) AndAlso yEntero > (desY + 69 + AnchoMaxDatosEmpresa) Then
                                         If isCopia Then
                                             pDetalleCOPIA = Lin
                                             transportarCOPIA = True
-                                            ' Stores the resume point two rows back, as in A4, but
+                                            ' Stores the resume point one row back, as in A4, but
                                             ' only for the half being drawn.
-                                            tamPagCOPIA = cuentoLineas - 2
+                                            tamPagCOPIA = cuentoLineas - 1
                                         Else
                                             pDetalle = Lin
                                             transportar = True
-                                            tamPag = cuentoLineas - 2
+                                            tamPag = cuentoLineas - 1
                                         End If
                                         transportarAux = True
                                         Exit For
@@ -950,6 +969,7 @@ Public Class ClassImpresion
                                             pDetalle = 0
                                             transportar = False
                                         End If
+                                        transportarTMP = False
                                     End If
                                 Else
                                     yEntero += AnchoMaxDatosEmpresa
@@ -996,13 +1016,14 @@ Public Class ClassImpresion
                             yEntero += AnchoMaxDatosEmpresa
                             Dim lineasArea As Integer = 0
                             Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
+                            lineaBrush.Dispose()
                             tamLinea = L.MeasureString(lineas, Fuente10)
                             anchoLinea = CInt(tamLinea.Width)
                             If anchoLinea > limiteAnchoLinea Then
                                 lineasArea = anchoLinea \ limiteAnchoLinea
                             End If
-                            Dim yEnteroTMP As Integer = yEntero + lineasArea
-                            If yEnteroTMP > (desY + lineaFinalA5) Then
+                            Dim yEnteroTMP As Integer = yEntero + (AnchoMaxDatosEmpresa * lineasArea)
+                            If yEnteroTMP > (desY + lineaFinalA5) AndAlso yEntero > (desY + 69 + AnchoMaxDatosEmpresa) Then
                                 If isCopia Then
                                     sumaYSigueCOPIA = True
                                     pNotasCOPIA = Lin
@@ -1043,13 +1064,14 @@ Public Class ClassImpresion
                         yEntero += AnchoMaxDatosEmpresa
                         Dim lineasArea As Integer = 0
                         Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
+                        lineaBrush.Dispose()
                         tamLinea = L.MeasureString(lineas, Fuente10)
                         anchoLinea = CInt(tamLinea.Width)
                         If anchoLinea > limiteAnchoLinea Then
                             lineasArea = anchoLinea \ limiteAnchoLinea
                         End If
-                        Dim yEnteroTMP As Integer = yEntero + lineasArea
-                        If yEnteroTMP > (desY + lineaFinalA5) Then
+                        Dim yEnteroTMP As Integer = yEntero + (AnchoMaxDatosEmpresa * lineasArea)
+                        If yEnteroTMP > (desY + lineaFinalA5) AndAlso yEntero > (desY + 69 + AnchoMaxDatosEmpresa) Then
                             If isCopia Then
                                 pProteccionCOPIA = Lin
                                 sumaYSigueCOPIA = True
@@ -1134,6 +1156,7 @@ Public Class ClassImpresion
                         L.DrawString(lineas, fue, Brushes.White, desX + 7, desY + yFijoFechaFactura)
 
                     End If
+                    fue.Dispose()
                 End If
                 If sinPrecios = False Then
                     tamLinea = L.MeasureString("A", Fuente10)
