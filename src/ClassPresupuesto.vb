@@ -386,9 +386,9 @@ Public Class ClassPresupuesto
                 respComando = EjecutarComandoConTrasaccion()
                 If respComando > 0 Then bolRespuesta = True
                 If bolRespuesta Then
-                    ' The header is updated only when an amount changed. When it is, Concepto is
-                    ' sent along only if the line's Concepto also changed.
-                    If bolImporte Then
+                    ' The header is updated when an amount or the line's Concepto changed. When it
+                    ' is, Concepto is sent along only if the line's Concepto also changed.
+                    If bolImporte OrElse bolConcepto Then
                         listaParametros = New Dictionary(Of String, Object)
                         comandoSql = "UPDATE D_PRESUPUESTOS SET Total=@pTotal"
                         listaParametros.Add("@pTotal", entidad.Total)
@@ -406,7 +406,7 @@ Public Class ClassPresupuesto
                             bolTotal = False
                         End If
                     Else
-                        ' With no amount change, only the line update needs committing.
+                        ' With no amount or Concepto change, only the line update needs committing.
                         bolTotal = True
                     End If
                 End If
@@ -521,8 +521,8 @@ Public Class ClassPresupuesto
         Return True
     End Function
     ''' <summary>
-    ''' Deletes the header and then its lines in one transaction. The commit happens only if both
-    ''' commands return more than zero.
+    ''' Deletes the header and then its lines in one transaction. The commit happens only if the
+    ''' header delete returns more than zero and the lines delete does not return less than zero.
     ''' </summary>
     Public Function EliminarDocumento() As Boolean
         Dim bolRespuesta As Boolean = False
@@ -540,7 +540,7 @@ Public Class ClassPresupuesto
             listaParametros = New Dictionary(Of String, Object)
             listaParametros.Add("@pIdDocumento", entidad.Id)
             respComando = EjecutarComandoConTrasaccion()
-            If respComando <= 0 Then bolTotal = False
+            If respComando < 0 Then bolTotal = False
         End If
         If CerrarConexion(True, bolTotal) Then
             If bolTotal Then bolRespuesta = True
@@ -557,6 +557,7 @@ Public Class ClassPresupuesto
         respObtenerRegistro = ObtenerRegistro()
         If respObtenerRegistro.Key Then Return Nothing
         drRegistro = respObtenerRegistro.Value
+        If drRegistro Is Nothing Then Return Nothing
         Dim cLinea As New ClassEntidadLinea
         With cLinea
             .IdArticulo = CInt(drRegistro.Item("IdArticulo"))
