@@ -133,6 +133,7 @@ Public Class Form347
       If cDatos.tResp Is Nothing Then
         ' No continuar, da fallo la conexión con la BD
         Mensajin("NO SE HA PODIDO OBTENER LOS DATOS")
+        Cursor = Cursors.Default
         Return bAcumular
       End If
       Dgv.DataSource = cDatos.tResp
