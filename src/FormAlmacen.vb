@@ -738,6 +738,7 @@ Public Class FormAlmacen
             ' ShowDialog keeps this capture list blocked until the record form closes. In normal
             ' mode the record form opens as an MDI child of FormMain.
             frmNuevo.ShowDialog()
+            frmNuevo.Dispose()
         Else
             frmNuevo.MdiParent = FormMain
             frmNuevo.Show()
@@ -773,6 +774,7 @@ Public Class FormAlmacen
 
         If modoCaptura Then
             frmNuevo.ShowDialog()
+            frmNuevo.Dispose()
         Else
             frmNuevo.MdiParent = FormMain
             frmNuevo.Show()
