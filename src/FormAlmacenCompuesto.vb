@@ -80,12 +80,14 @@ Public Class FormAlmacenCompuesto
         If Not f.RegistroSeleccionado Is Nothing Then
             If CType(f.RegistroSeleccionado.Cells("Tipo").Value, TipoDeArticulo) <> TipoDeArticulo.Normal Then
                 Mensajin("SERVICIO O ARTÍCULO COMPUESTO NO SE ADMITE")
+                f.Dispose()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
 
             If CType(f.RegistroSeleccionado.Cells("Obsoleto").Value, Boolean) = True Then
                 Mensajin("EL ARTÍCULO SELECCIONADO ESTÁ DE BAJA")
+                f.Dispose()
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
