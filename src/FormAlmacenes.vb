@@ -18,6 +18,7 @@ Public Class FormAlmacenes
 
     ' VARIABLES GENERALES PARA EL FORMULARIO
     Private gridFormateada As Boolean = False
+    Private borradoConfirmado As Boolean = False
 
     ''' <summary>
     ''' Color True shows red for errors and False shows green for information. The timer is stopped
@@ -183,10 +184,8 @@ Public Class FormAlmacenes
         If CInt(claseBD.respEscalar) = 0 Then
             ' NO SE USA EL REGISTRO, PREGUNTA SI DE VERDAD QUIERE BORRAR
             If MessageBox.Show(String.Format("¿Está seguro que desea borrar el almacén {0}?", CStr(Dgv.CurrentRow.Cells("Descripcion").Value)), "Confirmar", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                ' BORRA EL REGISTRO CON EL MODULO DE SALVADO
-                If SalvarDatos(False) Then
-                    CargaDatos()
-                End If
+                ' EL BORRADO SE GUARDA EN Dgv_UserDeletedRow, CUANDO LA FILA YA ESTA BORRADA
+                borradoConfirmado = True
             Else
                 e.Cancel = True
             End If
@@ -194,6 +193,15 @@ Public Class FormAlmacenes
             ' SE USA EL REGISTRO
             Mensajin("EL REGISTRO A BORRAR SE USA", True)
             e.Cancel = True
+        End If
+    End Sub
+
+    Private Sub Dgv_UserDeletedRow(sender As Object, e As System.Windows.Forms.DataGridViewRowEventArgs) Handles Dgv.UserDeletedRow
+        If Not borradoConfirmado Then Exit Sub
+        borradoConfirmado = False
+        ' BORRA EL REGISTRO CON EL MODULO DE SALVADO
+        If SalvarDatos(False) Then
+            CargaDatos()
         End If
     End Sub
 
