@@ -85,9 +85,9 @@ Public Class FormAnticipos
         End If
 
         Dim Dt As New DataTable
-        Dim SumDebe As Single = 0
-        Dim SumHaber As Single = 0
-        Dim SumSaldo As Single = 0
+        Dim SumDebe As Decimal = 0
+        Dim SumHaber As Decimal = 0
+        Dim SumSaldo As Decimal = 0
         Dt = cAsociada.ObtenerSaldosPorTitular
 
         If Not Dt Is Nothing Then
@@ -96,8 +96,10 @@ Public Class FormAnticipos
             If Dt.Rows.Count > 0 Then
                 ' The sums are computed only when rows exist, so an empty table shows all three
                 ' totals as zero.
-                SumDebe = Dt.Compute("SUM(Debe)", vbNullString)
-                SumHaber = Dt.Compute("SUM(Haber)", vbNullString)
+                For Each fila As DataRow In Dt.Rows
+                    SumDebe += CDec(fila("Debe"))
+                    SumHaber += CDec(fila("Haber"))
+                Next
                 ' The balance is debit minus credit, e.g. Debe 300 and Haber 120 give 180.
                 SumSaldo = SumDebe - SumHaber
             End If
@@ -112,6 +114,7 @@ Public Class FormAnticipos
         Else
             ' This flag is checked only in Shown, where it closes the form.
             errorCargarDatos = True
+            Mensajin("ERROR AL CARGAR LOS DATOS")
         End If
 
 
