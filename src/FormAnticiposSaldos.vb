@@ -67,11 +67,11 @@ Public Class FormAnticiposSaldos
         tRegistros = cAsociada.ObtenerSaldos
         If tRegistros IsNot Nothing Then
             Dgv.DataSource = tRegistros
-            ' On an empty table the total labels keep whatever text they already had.
+            ' On an empty table the total labels are shown as zero.
             If tRegistros.Rows.Count > 0 Then
-                Dim sumaDebe As Single = 0
-                Dim sumaHaber As Single = 0
-                Dim sumaSaldo As Single = 0
+                Dim sumaDebe As Decimal = 0
+                Dim sumaHaber As Decimal = 0
+                Dim sumaSaldo As Decimal = 0
                 sumaDebe = tRegistros.Compute("SUM(Debe)", Nothing)
                 sumaHaber = tRegistros.Compute("SUM(Haber)", Nothing)
                 ' Saldo is Debe minus Haber, e.g. Debe 500 and Haber 200 give 300.
@@ -80,6 +80,10 @@ Public Class FormAnticiposSaldos
                 LabelDebe.Text = sumaDebe.ToString("c")
                 LabelHaber.Text = sumaHaber.ToString("c")
                 LabelSaldo.Text = sumaSaldo.ToString("c")
+            Else
+                LabelDebe.Text = 0D.ToString("c")
+                LabelHaber.Text = 0D.ToString("c")
+                LabelSaldo.Text = 0D.ToString("c")
             End If
 
             Return True
@@ -148,7 +152,9 @@ Public Class FormAnticiposSaldos
 
     Private Sub BtnRefrescar_Click(sender As System.Object, e As System.EventArgs) Handles BtnRefrescar.Click
         Me.Cursor = Cursors.WaitCursor
-        CargaDatos()
+        If Not CargaDatos() Then
+            Mensajin("SE HA PRODUCIDO UN ERROR AL CARGAR LOS DATOS")
+        End If
         Me.Cursor = Cursors.Default
     End Sub
 
