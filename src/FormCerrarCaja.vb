@@ -318,7 +318,7 @@ Public Class FormCerrarCaja
             .Columns("Importe").DefaultCellStyle.Format = "c"
             .Columns("Importe").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         End With
-        gridComprasFormateada = True
+        gridAAFormateada = True
     End Sub
 
     Private Sub ButtonCerrarCaja_Click(sender As Object, e As EventArgs) Handles ButtonCerrarCaja.Click
@@ -366,14 +366,14 @@ Public Class FormCerrarCaja
         Dim anchoCaracteres As Integer = 40
         Dim lineaGuiones As String = ""
 
-        lineaGuiones = New String("-"c, anchoCaracteres)
-
         valor = pConfiguracion.Vertical("ANCHO EN CARACTERES CIERRE DE CAJA", False)
         If Not String.IsNullOrEmpty(valor) Then
             If IsNumeric(valor) Then
                 anchoCaracteres = CInt(valor)
             End If
         End If
+
+        lineaGuiones = New String("-"c, anchoCaracteres)
 
         Dim k As Integer = 0
         ' If no installed printer matches puestoImpresoraTickets, the PrintDocument keeps its
@@ -438,6 +438,9 @@ Public Class FormCerrarCaja
         For Each dr As DataGridViewRow In DgvResumen.Rows
             datoTitulo = CStr(dr.Cells("FORMA").Value)
             datoCantidad = CStr(dr.Cells("SALDO").Value)
+            If datoTitulo.Length > (anchoCaracteres - datoCantidad.Length) Then
+                datoTitulo = Mid(datoTitulo, 1, (anchoCaracteres - datoCantidad.Length))
+            End If
             L &= datoTitulo & Space(anchoCaracteres - datoTitulo.Length - datoCantidad.Length) & datoCantidad & vbCrLf
         Next
 
@@ -531,11 +534,13 @@ Public Class FormCerrarCaja
 
         ' With no X offset configured, or an offset of zero, a smaller 9-point font is used.
         If x = 0 Then
+            fuente.Dispose()
             fuente = New Font("COURIER NEW", 9, FontStyle.Bold)
         End If
 
         ' HasMorePages is never set, so the whole ticket is drawn on a single page.
         e.Graphics.DrawString(L, fuente, Brushes.Black, x, y)
+        fuente.Dispose()
 
     End Sub
 
@@ -589,7 +594,7 @@ Public Class FormCerrarCaja
         TextBoxFondo.ReadOnly = True
         TextBoxFondo.BackColor = Color.FromArgb(255, 255, 128)
         TextBoxFondo.TextAlign = HorizontalAlignment.Right
-        TextBoxFondo.Text = FormatNumber(TextBoxFondo.Text, gNumDecimales)
+        TextBoxFondo.Text = FormatNumber(fondoFinal, gNumDecimales)
 
         LabelEfectivoSaldo.Text = FormatNumber(cajaFinal, gNumDecimales)
         ButtonCerrarCaja.Enabled = True
