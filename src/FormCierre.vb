@@ -304,7 +304,7 @@ Public Class FormCierre
 
         End With
 
-        gridComprasFormateada = True
+        gridAAFormateada = True
     End Sub
 
 
@@ -358,11 +358,11 @@ Public Class FormCierre
     Private Sub FormCierre_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If seVerifico = True Then
             Try
-                ' This instance is built only to get its type for the MDI child search.
-                Dim frmTipo As New FormCierresCaja
+                ' This type is used for the MDI child search.
+                Dim frmTipo As Type = GetType(FormCierresCaja)
                 ' Only the first open child of that type is refreshed. If there is none, nothing
                 ' happens.
-                Dim frmC As Form = My.Forms.FormMain.MdiChildren.FirstOrDefault(Function(x) x.GetType Is frmTipo.GetType)
+                Dim frmC As Form = My.Forms.FormMain.MdiChildren.FirstOrDefault(Function(x) x.GetType Is frmTipo)
                 If Not frmC Is Nothing Then
                     CType(frmC, FormCierresCaja).ActualizarDatos()
                 End If
