@@ -152,6 +152,10 @@ Public Class FormCierresCaja
     ''' This reloads with the dates currently in the pickers and skips the date-order check.
     ''' </summary>
     Public Sub ActualizarDatos()
-        CargarDatos()
+        If CargarDatos() Then
+            Dgv.DataSource = cAsociada.dsBD.Tables("V_CIERRES")
+        Else
+            Mensajin("ERROR AL CARGAR EL LISTADOS DE CIERRES DE CAJA", True)
+        End If
     End Sub
 End Class
