@@ -207,8 +207,8 @@ Public Class FormClienteFicha
 
     Private Function Comprobaciones() As Boolean
         ' The NIF is required unless the setting is exactly "0". A missing setting was turned into
-        ' "1" on load. Unlike the name, the NIF is not trimmed, so spaces count as content.
-        If Not dniObligatorio = "0" AndAlso TexNIF.Text.Length = 0 Then
+        ' "1" on load. A NIF of only spaces counts as empty.
+        If Not dniObligatorio = "0" AndAlso TexNIF.Text.Trim.Length = 0 Then
             Mensajin("NIF OBLIGATORIO")
             TexNIF.Focus()
             Return False
@@ -271,7 +271,7 @@ Public Class FormClienteFicha
             cAsociada.entidad.TitularExtra = TexExtra.Text
             ' The items are "1" to "4", so CByte always fits here.
             cAsociada.entidad.TipoPVP = CByte(ComboBoxPVP.SelectedItem)
-            cAsociada.entidad.Descuento = CSng(TexDescuento.Text)
+            cAsociada.entidad.Descuento = CSng(TexDescuento.Text.Replace(".", ","))
             cAsociada.entidad.Alerta = TexAlerta.Text
         Catch ex As Exception
             MsgBox("ERROR AL ASIGNAR LOS DATOS DEL CLIENTE" & vbNewLine & ex.Message, MsgBoxStyle.Critical)
