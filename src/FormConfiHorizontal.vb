@@ -126,6 +126,9 @@ Public Class FormConfiHorizontal
                     If Not pConfiguracion.CargarHorizontal Then
                         CerrarPrograma()
                     End If
+                Else
+                    e.Cancel = True
+                    MessageBox.Show("No se han podido guardar los cambios.", "Comprobaciones", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
 
                 PararMensajin()
