@@ -213,21 +213,25 @@ Public Class FormConsultaDocumentos
             ' were.
             If midatatable IsNot Nothing Then
 
-                Dim totalimporte As Single = 0
-                Dim totalpendiente As Single = 0
+                Dim totalimporte As Decimal = 0
+                Dim totalpendiente As Decimal = 0
 
                 Me.DgvDocumentos.DataSource = midatatable
 
-                ' Compute over an empty table gives DBNull, so sums are only taken when there are
-                ' rows. Otherwise the totals stay at 0.
+                ' The amounts are added row by row in Decimal, so the totals keep their cents. An
+                ' empty table leaves them at 0.
                 If midatatable.Rows.Count > 0 Then
-                    totalimporte = midatatable.Compute("SUM(Facturado)", Nothing)
+                    For Each fila As DataRow In midatatable.Rows
+                        totalimporte += CDec(fila("Facturado"))
+                    Next
                 End If
                 ' Only invoices and purchases (and type R) carry a Pendiente column. For the other
                 ' types, the pending total and its caption are hidden.
                 If Me.TipoDocumento = "F" Or Me.TipoDocumento = "R" Or Me.TipoDocumento = "C" Then
                     If midatatable.Rows.Count > 0 Then
-                        totalpendiente = midatatable.Compute("SUM(Pendiente)", Nothing)
+                        For Each fila As DataRow In midatatable.Rows
+                            totalpendiente += CDec(fila("Pendiente"))
+                        Next
                     End If
                     Me.LabelLeyendaTotalPendiente.Visible = True
                     Me.LabelTotalPendiente.Visible = True
@@ -622,7 +626,7 @@ Public Class FormConsultaDocumentos
 
     Private Sub CheckBoxFechas_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxFechas.CheckedChanged
         ' This only warns. The list is not reloaded until the user refreshes.
-        If Me.TitularId = 0 Then
+        If Me.localTitularId = 0 Then
             Mensajin("SELECCIONE UN TITULAR O NO TENDRÁ EFECTO", True)
         End If
     End Sub
@@ -809,7 +813,7 @@ Public Class FormConsultaDocumentos
                 Copiacolumna.HeaderText = columna.HeaderText
                 ' Visibility is copied so the hidden Id column stays hidden in print.
                 Copiacolumna.Visible = columna.Visible
-                Copiacolumna.DefaultCellStyle = columna.DefaultCellStyle
+                Copiacolumna.DefaultCellStyle = columna.DefaultCellStyle.Clone()
                 With Copiacolumna
                     .DefaultCellStyle.ForeColor = Color.Black
                     .DefaultCellStyle.Font = gridImpresion.DefaultCellStyle.Font
