@@ -118,8 +118,8 @@ Public Class FormDocumentosPendientes
     Private Sub CargaDatos()
         Dim claseBD As New ClassBD
         Dim tabla As New DataTable
-        Dim sumatorioFacturado As Single = 0
-        Dim sumatorioPendiente As Single = 0
+        Dim sumatorioFacturado As Decimal = 0
+        Dim sumatorioPendiente As Decimal = 0
 
         With claseBD
             .listaParametros = New Dictionary(Of String, Object)
@@ -144,11 +144,13 @@ Public Class FormDocumentosPendientes
         If tabla IsNot Nothing Then
             sumatorioPendiente = 0
             DgvDocumentos.DataSource = tabla
-            ' On an empty table, Compute returns DBNull, which cannot be converted to Single. The
-            ' guard keeps the total at 0 instead.
+            ' The amounts are added row by row in Decimal, so the total keeps its cents. An empty
+            ' table keeps the total at 0.
             If tabla.Rows.Count > 0 Then
-                sumatorioFacturado = tabla.Compute("SUM(Facturado)", Nothing)
-                sumatorioPendiente = tabla.Compute("SUM(Pendiente)", Nothing)
+                For Each fila As DataRow In tabla.Rows
+                    sumatorioFacturado += CDec(fila("Facturado"))
+                    sumatorioPendiente += CDec(fila("Pendiente"))
+                Next
             End If
             LabelTotalPendiente.Text = sumatorioPendiente.ToString("c")
             ' Formatting runs once per form instance, after the first load that returns a table.
