@@ -34,6 +34,7 @@ Public Class FormFamilias
     ''' Lets CargaDatos reload the data without formatting the grid again.
     ''' </summary>
     Private gridFormateada As Boolean = False
+    Private borradoConfirmado As Boolean = False
 
 
     ' ************************************************************************************************
@@ -342,13 +343,23 @@ Public Class FormFamilias
 
         ' SI LLEGA AQUI, ES PORQUE PUEDE BORRAR
         If MessageBox.Show(String.Format("¿Está seguro que desea borrar la familia {0}?", CStr(Dgv.CurrentRow.Cells("Descripcion").Value)), "Confirmar", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            ' Saves without asking, and refreshes the grid only when SalvarDatos returns True.
-            If SalvarDatos(False) Then CargaDatos()
+            ' Saving happens in UserDeletedRow, once the grid has removed the row.
+            borradoConfirmado = True
         Else
             ' Answering No cancels the row removal in the grid.
             e.Cancel = True
         End If
 
+
+    End Sub
+
+
+    Private Sub Dgv_UserDeletedRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles Dgv.UserDeletedRow
+
+        If Not borradoConfirmado Then Exit Sub
+        borradoConfirmado = False
+        ' Saves without asking, and refreshes the grid only when SalvarDatos returns True.
+        If SalvarDatos(False) Then CargaDatos()
 
     End Sub
 
