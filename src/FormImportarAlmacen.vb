@@ -162,6 +162,7 @@ Public Class FormImportarAlmacen
             ' If the selector is closed without a choice, seleccionado is left empty.
             If String.IsNullOrEmpty(f.seleccionado) Then
                 Mensajin("NO SE HA SELECCIONADO LA HOJA DEL EXCEL", "R")
+                f.Dispose()
                 ButtonSeleccionarExcel.Enabled = True
                 Me.Cursor = Cursors.Default
                 Exit Sub
@@ -174,6 +175,7 @@ Public Class FormImportarAlmacen
 
             tExcel = New DataTable
             tExcel = cAsociada.ObtenerDatosExcel(nombreExcel, nombreHoja)
+            ButtonImportar.Enabled = False
             ' When ObtenerDatosExcel returns Nothing, no message is shown.
             If tExcel IsNot Nothing Then
                 If tExcel.Rows.Count = 0 Then
@@ -262,11 +264,14 @@ Public Class FormImportarAlmacen
                 Exit Sub
             End If
 
+            ButtonImportar.Enabled = False
+
             ' The table is emptied before the first insert. If an insert fails later, the table
             ' keeps only the rows inserted before it.
             If Not cAsociada.VaciarTabla("ALMACEN") Then
                 MensajinFijo = False
                 Mensajin("NO SE HA PODIDO VACIAR LA TABLA DE ALMACÉN", "R")
+                ButtonImportar.Enabled = True
                 Me.Cursor = Cursors.Default
                 Exit Sub
             End If
@@ -290,9 +295,14 @@ Public Class FormImportarAlmacen
             Dim contador As Integer = 1
             Dim valor
             For Each r As DataRow In tExcel.Rows
+                almacen.entidad.Stock = 0
+                almacen.entidad.PVP1 = 0
+                almacen.entidad.PC = 0
+                almacen.entidad.IgicVenta = 0
+                almacen.entidad.IgicCompra = 0
                 '1 => Codigo
                 If Not String.IsNullOrEmpty(COL("Codigo")) Then
-                    valor = CStr(r.Item(COL("Codigo").ToString)).Trim
+                    valor = r.Item(COL("Codigo").ToString).ToString.Trim
                     If Not String.IsNullOrEmpty(valor) Then
                         ' This cuts the code to 16 characters, the length shown in the grid. Mid
                         ' returns shorter strings whole.
@@ -307,7 +317,7 @@ Public Class FormImportarAlmacen
                 End If
                 '2 => Descripcion
                 If Not String.IsNullOrEmpty(COL("Descripcion")) Then
-                    valor = CStr(r.Item(COL("Descripcion").ToString)).Trim
+                    valor = r.Item(COL("Descripcion").ToString).ToString.Trim
                     If Not String.IsNullOrEmpty(valor) Then
                         almacen.entidad.Descripcion = Mid(valor, 1, 50)
                     Else
@@ -321,7 +331,7 @@ Public Class FormImportarAlmacen
                 '3 => Stock
                 If Not String.IsNullOrEmpty(COL("Stock")) Then
                     If Not String.IsNullOrEmpty(COL("Stock")) Then
-                        valor = CStr(r.Item(COL("Stock").ToString)).Trim
+                        valor = r.Item(COL("Stock").ToString).ToString.Trim
                         If Not String.IsNullOrEmpty(valor) Then
                             ' TryParse uses the current culture, so under a Spanish culture "3,5"
                             ' gives 3.5. Text that does not parse stores 0.
@@ -332,7 +342,7 @@ Public Class FormImportarAlmacen
                 '4 => PVP
                 If Not String.IsNullOrEmpty(COL("PVP")) Then
                     If Not String.IsNullOrEmpty(COL("PVP")) Then
-                        valor = CStr(r.Item(COL("PVP").ToString)).Trim
+                        valor = r.Item(COL("PVP").ToString).ToString.Trim
                         If Not String.IsNullOrEmpty(valor) Then
                             Single.TryParse(valor, almacen.entidad.PVP1)
                         End If
@@ -341,7 +351,7 @@ Public Class FormImportarAlmacen
                 '5 => PC
                 If Not String.IsNullOrEmpty(COL("PC")) Then
                     If Not String.IsNullOrEmpty(COL("PC")) Then
-                        valor = CStr(r.Item(COL("PC").ToString)).Trim
+                        valor = r.Item(COL("PC").ToString).ToString.Trim
                         If Not String.IsNullOrEmpty(valor) Then
                             Single.TryParse(valor, almacen.entidad.PC)
                         End If
@@ -350,7 +360,7 @@ Public Class FormImportarAlmacen
                 '6 => Impuesto venta
                 If Not String.IsNullOrEmpty(COL("Impuesto venta")) Then
                     If Not String.IsNullOrEmpty(COL("Impuesto venta")) Then
-                        valor = CStr(r.Item(COL("Impuesto venta").ToString)).Trim
+                        valor = r.Item(COL("Impuesto venta").ToString).ToString.Trim
                         If Not String.IsNullOrEmpty(valor) Then
                             Single.TryParse(valor, almacen.entidad.IgicVenta)
                         End If
@@ -359,7 +369,7 @@ Public Class FormImportarAlmacen
                 '7 => Impuesto compra
                 If Not String.IsNullOrEmpty(COL("Impuesto compra")) Then
                     If Not String.IsNullOrEmpty(COL("Impuesto compra")) Then
-                        valor = CStr(r.Item(COL("Impuesto compra").ToString)).Trim
+                        valor = r.Item(COL("Impuesto compra").ToString).ToString.Trim
                         If Not String.IsNullOrEmpty(valor) Then
                             Single.TryParse(valor, almacen.entidad.IgicCompra)
                         End If
@@ -369,6 +379,7 @@ Public Class FormImportarAlmacen
                 If Not almacen.InsertarRegistro Then
                     MensajinFijo = False
                     Mensajin($"EL PROCESO HA FALLADO EN EL REGISTRO DEL EXCEL CON CÓDIGO {r.Item(COL("Codigo").ToString)}", "R")
+                    ButtonImportar.Enabled = True
                     Me.Cursor = Cursors.Default
                     Exit Sub
                 End If
@@ -387,6 +398,7 @@ Public Class FormImportarAlmacen
             ' seconds.
             MensajinFijo = False
             Mensajin("PROCESO DE IMPORTACIÓN FINALIZADO SATISFACTORIAMENTE", "V")
+            ButtonImportar.Enabled = True
 
         Else
             Mensajin("NO EXISTE NINGÚN CAMPO ASOCIADO ENTRE EL ORIGEN Y EL DESTINO DE LA IMPORTACIÓN", "R")
