@@ -136,7 +136,7 @@ Public Class FormImprimirDocumentos
             parametros.Add("@pFecha1", fecha1)
             parametros.Add("@pFecha2", fecha2)
             If idOperario > 0 Then
-                sentenciaSql &= " AND (Id_operario=@pComisionistaId)"
+                sentenciaSql &= " AND (IdOperario=@pComisionistaId)"
                 parametros.Add("@pComisionistaId", idOperario)
             End If
         Else
@@ -146,13 +146,13 @@ Public Class FormImprimirDocumentos
             parametros.Add("@pFecha1", fecha1)
             parametros.Add("@pFecha2", fecha2)
             If tipo = "CON FACTURA" Then
-                sentenciaSql &= " AND (Factura<>@pFactura)"
+                sentenciaSql &= " AND (NumFactura<>@pFactura)"
             ElseIf tipo = "SIN FACTURA" Then
-                sentenciaSql &= " AND (Factura=@pFactura)"
+                sentenciaSql &= " AND (NumFactura=@pFactura)"
             End If
             parametros.Add("@pFactura", String.Empty)
             If idOperario > 0 Then
-                sentenciaSql &= " AND (Id_operario=@pComisionistaId)"
+                sentenciaSql &= " AND (IdOperario=@pComisionistaId)"
                 parametros.Add("@pComisionistaId", idOperario)
             End If
 
@@ -362,10 +362,8 @@ Public Class FormImprimirDocumentos
                     row.Cells("Imprimir").Value = False
                 End If
             Else
-                ' Rows that already hold a value are inverted rather than set to the checkbox
-                ' state. A row ticked by hand becomes unticked when "Marcar" is checked, while
-                ' untouched rows follow the checkbox.
-                row.Cells("Imprimir").Value = Not CBool(row.Cells("Imprimir").Value)
+                ' Rows that already hold a value are also set to the checkbox state.
+                row.Cells("Imprimir").Value = CheckBoxMarcar.Checked
             End If
         Next
     End Sub
