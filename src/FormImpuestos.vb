@@ -138,9 +138,9 @@ Public Class FormImpuestos
                             ' Compute returns DBNull when no row has this rate, and that rate then
                             ' gets no subtotal row.
                             If Not IsDBNull(SumBase) Then
-                                Dim Base As Single = SumBase
-                                Dim ImporteImpuesto As Single = cAsociada.dsBD.Tables("LIQUIDACION-IMPUESTOS").Compute("SUM(Impuesto)", filtro)
-                                Dim Total As Single = cAsociada.dsBD.Tables("LIQUIDACION-IMPUESTOS").Compute("SUM(Total)", filtro)
+                                Dim Base As Decimal = SumBase
+                                Dim ImporteImpuesto As Decimal = cAsociada.dsBD.Tables("LIQUIDACION-IMPUESTOS").Compute("SUM(Impuesto)", filtro)
+                                Dim Total As Decimal = cAsociada.dsBD.Tables("LIQUIDACION-IMPUESTOS").Compute("SUM(Total)", filtro)
                                 Dim NewRow As DataRow = cAsociada.dsBD.Tables("LIQUIDACION-IMPUESTOS").NewRow()
                                 ' The "SUMA" prefix is how FormateaFilasTotales and the
                                 ' double-click tell subtotal rows from documents, so both must
