@@ -80,9 +80,10 @@ Public Class FormGesDocTipos
         cDatos.comandoSql = "INSERT INTO GESTION_DOCUMENTAL_TIPOS (Tipo) VALUES (@pTipo)"
         cDatos.listaParametros = New Dictionary(Of String, Object)
         cDatos.listaParametros.Add("@pTipo", nuevo)
+        PararMensajin()
         If EjecutarYRecargar() Then
             TextBoxTipo.Text = ""
-            Mensajin("OK", False)
+            If Not LabelMensajin.Visible Then Mensajin("OK", False)
         Else
             Mensajin("TIPO NO INTRODUCIDO")
         End If

@@ -130,14 +130,14 @@ Public Class FormImpuestosTipos
                 If CargaImpuestos() Then
                     ' The list is rebound only after a successful reload.
                     CargaDatos()
+                    'Mostrar mensaje Ok
+                    Mensajin("OK", False)
                 Else
                     'No se ha podido leer la BD
                     Mensajin("NO SE HA PODIDO RECARGAR DATOS")
                 End If
                 'Limpiar TextBoxTipo
                 TextBoxTipo.Text = ""
-                'Mostrar mensaje Ok
-                Mensajin("OK", False)
             Else
                 'No se ha podido insertar
                 Mensajin("VALOR NO INTRODUCIDO")
