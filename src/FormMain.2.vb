@@ -272,7 +272,9 @@ Partial Public Class FormMain
                 PictureBoxLogo.Image = Nothing
             Else
                 Using str As New FileStream(strNombreLogo, FileMode.Open, FileAccess.Read)
-                    PictureBoxLogo.Image = Image.FromStream(str)
+                    Using imgLogo As Image = Image.FromStream(str)
+                        PictureBoxLogo.Image = New Bitmap(imgLogo)
+                    End Using
                 End Using
             End If
         End If
@@ -505,7 +507,10 @@ Partial Public Class FormMain
                 extension = Path.GetExtension(archivoACopiar).ToLower
 
                 If extension = ".jpg" Then
-                    Dim img As New System.Drawing.Bitmap(System.Drawing.Image.FromFile(archivoACopiar))
+                    Dim img As System.Drawing.Bitmap
+                    Using imgArchivo As Image = System.Drawing.Image.FromFile(archivoACopiar)
+                        img = New System.Drawing.Bitmap(imgArchivo)
+                    End Using
                     Dim imgNueva As Bitmap = Nothing
                     ' A square image takes the width branch, so only max_ancho_logo applies to it.
                     ' An image within its limit is copied unchanged.
@@ -526,6 +531,7 @@ Partial Public Class FormMain
                             graph.InterpolationMode = InterpolationMode.HighQualityBicubic
                             graph.PixelOffsetMode = PixelOffsetMode.HighQuality
                             graph.DrawImage(img, New Rectangle(0, 0, imgNueva.Width, imgNueva.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel)
+                            graph.Dispose()
                             ' carpetaDatos is joined straight onto the file name, so it has to end
                             ' with a path separator.
                             imgNueva.Save(String.Concat(carpetaDatos, "Logo.jpg"), Imaging.ImageFormat.Jpeg)
@@ -547,11 +553,15 @@ Partial Public Class FormMain
                             graph.InterpolationMode = InterpolationMode.HighQualityBicubic
                             graph.PixelOffsetMode = PixelOffsetMode.HighQuality
                             graph.DrawImage(img, New Rectangle(0, 0, imgNueva.Width, imgNueva.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel)
+                            graph.Dispose()
                             imgNueva.Save(String.Concat(carpetaDatos, "Logo.jpg"), Imaging.ImageFormat.Jpeg)
                         Else
                             My.Computer.FileSystem.CopyFile(archivoACopiar, String.Concat(carpetaDatos, "Logo.jpg"), True)
                         End If
                     End If
+
+                    img.Dispose()
+                    If imgNueva IsNot Nothing Then imgNueva.Dispose()
 
                     ' Saving a JPG removes any Logo.png, and the PNG branch removes any Logo.jpg,
                     ' so only one Logo file is left in carpetaDatos.
@@ -563,7 +573,10 @@ Partial Public Class FormMain
                     ' FormMain_Load runs.
                     MsgBox("Logo sustituido satisfactoriamente.", MsgBoxStyle.Information)
                 ElseIf extension = ".png" Then
-                    Dim img As New System.Drawing.Bitmap(System.Drawing.Image.FromFile(archivoACopiar))
+                    Dim img As System.Drawing.Bitmap
+                    Using imgArchivo As Image = System.Drawing.Image.FromFile(archivoACopiar)
+                        img = New System.Drawing.Bitmap(imgArchivo)
+                    End Using
                     Dim imgNueva As Bitmap = Nothing
                     If img.Width >= img.Height Then
                         If img.Width > max_ancho_logo Then
@@ -577,6 +590,7 @@ Partial Public Class FormMain
                             graph.InterpolationMode = InterpolationMode.HighQualityBicubic
                             graph.PixelOffsetMode = PixelOffsetMode.HighQuality
                             graph.DrawImage(img, New Rectangle(0, 0, imgNueva.Width, imgNueva.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel)
+                            graph.Dispose()
                             imgNueva.Save(String.Concat(carpetaDatos, "Logo.png"), Imaging.ImageFormat.Png)
                         Else
                             My.Computer.FileSystem.CopyFile(archivoACopiar, String.Concat(carpetaDatos, "Logo.png"), True)
@@ -593,11 +607,15 @@ Partial Public Class FormMain
                             graph.InterpolationMode = InterpolationMode.HighQualityBicubic
                             graph.PixelOffsetMode = PixelOffsetMode.HighQuality
                             graph.DrawImage(img, New Rectangle(0, 0, imgNueva.Width, imgNueva.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel)
+                            graph.Dispose()
                             imgNueva.Save(String.Concat(carpetaDatos, "Logo.png"), Imaging.ImageFormat.Png)
                         Else
                             My.Computer.FileSystem.CopyFile(archivoACopiar, String.Concat(carpetaDatos, "Logo.png"), True)
                         End If
                     End If
+
+                    img.Dispose()
+                    If imgNueva IsNot Nothing Then imgNueva.Dispose()
 
                     If My.Computer.FileSystem.FileExists(String.Concat(carpetaDatos, "Logo.jpg")) Then
                         My.Computer.FileSystem.DeleteFile(String.Concat(carpetaDatos, "Logo.jpg"))
