@@ -380,9 +380,8 @@ Public Class FormPresupuestoFacAlb
 
         'Marcar/Desmarcar todos.
         For Each r As DataGridViewRow In Dgv.Rows
-            ' Each row's tick is inverted rather than set to CheckBoxMarcar.Checked. CBool turns
-            ' an untouched Nothing cell into False, so that row becomes ticked.
-            r.Cells("Marcar").Value = Not CBool(r.Cells("Marcar").Value)
+            ' Each row's tick is set to CheckBoxMarcar.Checked, whatever it held before.
+            r.Cells("Marcar").Value = CheckBoxMarcar.Checked
         Next
     End Sub
 
