@@ -211,7 +211,7 @@ Public Class FormProveedorFicha
   End Function
   Private Function Comprobaciones() As Boolean
     ' Revisamos el campo NIF en función de la configuración
-    If dniObligatorio <> "0" AndAlso TexNIF.Text.Length = 0 Then
+    If dniObligatorio <> "0" AndAlso TexNIF.Text.Trim.Length = 0 Then
       Mensajin("NIF OBLIGATORIO", True)
       TexNIF.Focus()
       Return False
