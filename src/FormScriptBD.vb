@@ -1,12 +1,12 @@
 Imports System.IO
 ''' <summary>
 ''' Backs up the data file, then runs the listed .sql scripts and records the highest numbered one
-''' that succeeded. Scripts numbered at or below the stored value are skipped.
+''' that succeeded with no failed one below it. Scripts numbered at or below the stored value are skipped.
 ''' </summary>
 Public Class FormScriptBd
     ''' <summary>
-    ''' Loaded once in the Load handler and changed only by the manual entry on Label2. Running
-    ''' scripts updates the configuration but not this field.
+    ''' Loaded once in the Load handler and changed by the manual entry on Label2 and by a run
+    ''' that records a higher script number.
     ''' </summary>
     Dim idUltimoScriptOld As Integer = 0
 
@@ -59,7 +59,7 @@ Public Class FormScriptBd
                 Try
 
                     ' The number is the 3 characters that start 12 after "brinolix-". For example,
-                    ' "brinolix-abcd042.sql" gives "042", which is 42. A value that is neither
+                    ' "brinolix-abc042.sql" gives "042", which is 42. A value that is neither
                     ' numeric nor "tmp" throws in CInt and stops the run.
                     Dim contInicio As Integer = InStr(cadaScript, "brinolix-")
                     Dim npart As String = Mid(cadaScript, contInicio + 12, 3)
@@ -80,8 +80,8 @@ Public Class FormScriptBd
 
                         Dim blnEjecutado As Boolean = False
 
-                        ' Only the exact result "ERROR" counts as a failure. A failed script does
-                        ' not stop the loop, and later scripts can still raise indice.
+                        ' Only the exact result "ERROR" counts as a failure. A failed numbered
+                        ' script stops the loop, so the recorded number stays below it.
                         linkScript.respEscalar = linkScript.EjecutarEscalar("")
                         If linkScript.respEscalar Is Nothing Then
                             TextBoxContenidoScript.AppendText(vbCrLf & "EJECUTADO CORRECTAMENTE")
@@ -100,16 +100,18 @@ Public Class FormScriptBd
                                     indice = nPartScript
                                 End If
                             End If
+                        ElseIf npart <> "tmp" Then
+                            Exit For
                         End If
                     End If
 
 
                 Catch ex As Exception
-                    ' Any exception stops the remaining scripts. It also skips the configuration
-                    ' update, so scripts that already ran in this pass are not recorded.
+                    ' Any exception stops the remaining scripts. Scripts that already ran in this
+                    ' pass are still recorded.
                     Me.Cursor = Cursors.Default
                     MsgBox("Se ha producido un error al recuperar el contenido del archivo " & cadaScript, MsgBoxStyle.Critical)
-                    Exit Sub
+                    Exit For
                 End Try
             Next
             TextBoxContenidoScript.AppendText(vbCrLf & "##########################################" & vbCrLf)
@@ -118,6 +120,7 @@ Public Class FormScriptBd
             If (indice > idUltimoScriptOld) Then
                 pConfiguracion("ID_ULTIMO_SCRIPT", "APLICACION", "TEXT", False) = indice
                 LabeIdUltimoScript.Text = String.Format("Último script: {0}", indice.ToString)
+                idUltimoScriptOld = indice
             End If
         End If
         Me.Cursor = Cursors.Default
