@@ -140,7 +140,7 @@ Public Class FormTPVS
         Dim tablaNueva As New DataTable
         ' SI HAY NULOS - PONER A CERO - PARA ASÍ/NO poner a cero en BD los campos a nulos.
         For Each rr As DataRow In DScomun.Tables(tabla).Rows
-            If IsDBNull(rr("Fondo")) Then rr("Fondo") = 0
+            If rr.RowState <> DataRowState.Deleted AndAlso IsDBNull(rr("Fondo")) Then rr("Fondo") = 0
         Next
 
 
