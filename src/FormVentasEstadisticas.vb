@@ -165,7 +165,7 @@ Public Class FormVentasEstadisticas
         ' Mid from position 3 keeps the last two digits, so "2016" gives "16" and the previous
         ' year "15". The view's Anyo column is filtered and compared against this two-digit form.
         AnyoStr = Mid(LabelAnyo.Text, 3)
-        Anyo2Str = CStr(CInt(AnyoStr) - 1)
+        Anyo2Str = Mid(CStr(CInt(LabelAnyo.Text) - 1), 3)
         OperarioId = (DirectCast(ComboBoxOperarios.SelectedItem, KeyValuePair(Of Integer, String))).Key
         If OperarioId = 0 Then
             ' Anyo stays empty until EjecutaConsulta copies the label into it. Until then Rows
