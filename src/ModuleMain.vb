@@ -833,10 +833,10 @@ Module ModuleMain
     Public Sub SalvarError(ByVal DescripcionError As String)
         Dim objStreamW As StreamWriter = Nothing
         Try
+            ' el primer paramatro indica el nombre del archivo
+            ' el segundo paramaetro indica si se agrega o se crea nuevo
+            objStreamW = New StreamWriter(carpetaDatos & "ErroresBrinoLix.txt", True)
             Using objStreamW
-                ' el primer paramatro indica el nombre del archivo
-                ' el segundo paramaetro indica si se agrega o se crea nuevo
-                objStreamW = New StreamWriter(carpetaDatos & "ErroresBrinoLix.txt", True)
                 ' se captura el texto
                 objStreamW.WriteLine(puestoNombre & vbTab & Now.ToString & ": " & DescripcionError & vbCrLf & "----------------------------------------------------")
                 ' se cierra el archivo
