@@ -31,6 +31,23 @@ Public Class ClientesComprasTests
     End Sub
 
     <Fact>
+    Public Sub FichaDeClienteGuardaElDescuentoEscritoConPunto()
+        NuevaBase()
+        GetType(ModuleMain).GetField("cDatos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, New ClassBD)
+        CargaUsuarios()
+        CargaFormas()
+        DemoFinalizada = False      ' within the trial, as Proteccion leaves it
+        Dim f As New FormClienteFicha
+        f.Show()
+        f.TexNombreRazon.Text = "PEREZ, LUIS"
+        f.TexNIF.Text = "11111111H"
+        f.TexDescuento.Text = "12.5"
+        f.ButtonGrabar.PerformClick()
+        Assert.Equal(12.5, CDbl(Sql("SELECT Descuento FROM CLIENTES WHERE Nif='11111111H'")))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub NifRepetidoSoloCuentaEnOtroCliente()
         NuevaBase()
         Dim existente As ClassClientes = NuevoCliente("UNO", "11111111H")
@@ -144,6 +161,25 @@ Public Class ClientesComprasTests
         Assert.True(borrar.EliminarDocumento())
         Assert.Equal(10.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Codigo='EXIST'")))
         Assert.Equal(0.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Codigo='NUEVO'")))
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM D_COMPRAS")))
+    End Sub
+
+    <Fact>
+    Public Sub LineasBorradasDeUnaCompraRetiranSuStockYLaCompraVaciaSeBorra()
+        Dim compra As ClassCompra = GrabarCompra()
+        For Each codigo In {"EXIST", "NUEVO"}
+            Dim linea As New ClassEntidadLinea With {.Id = CInt(Sql("SELECT Id FROM D_COMPRAS_LINEAS WHERE Codigo=@p0", codigo)),
+                                                     .IdArticulo = CInt(Sql("SELECT Id FROM ALMACEN WHERE Codigo=@p0", codigo)),
+                                                     .Cantidad = CSng(Sql("SELECT Cantidad FROM D_COMPRAS_LINEAS WHERE Codigo=@p0", codigo)), .PC = 2}
+            Assert.True(compra.EliminarLinea(linea))
+        Next
+        Assert.Equal(10.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Codigo='EXIST'")))
+        Assert.Equal(0.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Codigo='NUEVO'")))
+
+        ' The purchase left without lines can still be deleted.
+        Dim borrar As New ClassCompra
+        borrar.entidad.Id = compra.entidad.Id
+        Assert.True(borrar.EliminarDocumento())
         Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM D_COMPRAS")))
     End Sub
 

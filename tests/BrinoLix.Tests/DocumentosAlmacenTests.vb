@@ -112,6 +112,12 @@ Public Class DocumentosAlmacenTests
         ' A line already gone changes nothing.
         Assert.False(albaran.EliminarLinea(linea))
         Assert.Equal(10.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Id=" & idArticulo)))
+
+        ' The note left without lines can still be deleted.
+        Dim borrar As New ClassAlbaran
+        borrar.entidad.Id = albaran.entidad.Id
+        Assert.True(borrar.EliminarDocumento())
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM D_ALBARANES")))
     End Sub
 
     <Fact>

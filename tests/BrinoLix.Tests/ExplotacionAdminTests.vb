@@ -361,6 +361,17 @@ Public Class ExplotacionAdminTests
         f.ButtonEjecutarScript.Enabled = True
         f.ButtonEjecutarScript.PerformClick()
         Assert.DoesNotContain("EJECUTADO", f.TextBoxContenidoScript.Text)
+
+        ' A failed script stops the run and stays next: the one after it waits.
+        File.WriteAllText(script.Replace("scr001", "scr002"), "CREATE TABLE PRUEBA (Id INTEGER);")
+        File.WriteAllText(script.Replace("scr001", "scr003"), "CREATE TABLE OTRA (Id INTEGER);")
+        Array.ForEach(Directory.GetFiles(carpetaBase, "*.bak"), AddressOf File.Delete)
+        f.ListBoxArchivosScripts.Items.Add(script.Replace("scr001", "scr002"))
+        f.ListBoxArchivosScripts.Items.Add(script.Replace("scr001", "scr003"))
+        f.ButtonEjecutarScript.PerformClick()
+        Assert.Contains("ERROR EN LA EJECUCIÓN", f.TextBoxContenidoScript.Text)
+        Assert.DoesNotContain("scr003", f.TextBoxContenidoScript.Text)
+        Assert.Equal("1", pConfiguracion.Vertical("ID_ULTIMO_SCRIPT"))
         f.Close()
     End Sub
 
