@@ -60,8 +60,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._Id
         End Get
-        Set(ByVal Codcon As Integer)
-            Me._Id = Codcon
+        Set(ByVal value As Integer)
+            Me._Id = value
         End Set
     End Property
 
@@ -70,8 +70,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._Codigo
         End Get
-        Set(ByVal Codcon As String)
-            Me._Codigo = Codcon
+        Set(ByVal value As String)
+            Me._Codigo = value
         End Set
     End Property
 
@@ -90,8 +90,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._Descripcion
         End Get
-        Set(ByVal Codcon As String)
-            Me._Descripcion = Codcon
+        Set(ByVal value As String)
+            Me._Descripcion = value
         End Set
     End Property
 
@@ -104,8 +104,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._Stock
         End Get
-        Set(ByVal Codcon As Single)
-            Me._Stock = Codcon
+        Set(ByVal value As Single)
+            Me._Stock = value
         End Set
     End Property
 
@@ -114,8 +114,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._IdFamilia
         End Get
-        Set(ByVal Codcon As Integer)
-            Me._IdFamilia = Codcon
+        Set(ByVal value As Integer)
+            Me._IdFamilia = value
         End Set
     End Property
 
@@ -124,8 +124,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._IdSubfamilia
         End Get
-        Set(ByVal Codcon As Integer)
-            Me._IdSubfamilia = Codcon
+        Set(ByVal value As Integer)
+            Me._IdSubfamilia = value
         End Set
     End Property
 
@@ -138,8 +138,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._PVP1
         End Get
-        Set(ByVal Codcon As Single)
-            Me._PVP1 = Codcon
+        Set(ByVal value As Single)
+            Me._PVP1 = value
         End Set
     End Property
 
@@ -148,8 +148,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._PVP2
         End Get
-        Set(ByVal Codcon As Single)
-            Me._PVP2 = Codcon
+        Set(ByVal value As Single)
+            Me._PVP2 = value
         End Set
     End Property
 
@@ -158,8 +158,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._PVP3
         End Get
-        Set(ByVal Codcon As Single)
-            Me._PVP3 = Codcon
+        Set(ByVal value As Single)
+            Me._PVP3 = value
         End Set
     End Property
 
@@ -168,8 +168,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._PVP4
         End Get
-        Set(ByVal Codcon As Single)
-            Me._PVP4 = Codcon
+        Set(ByVal value As Single)
+            Me._PVP4 = value
         End Set
     End Property
 
@@ -178,8 +178,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._PC
         End Get
-        Set(ByVal Codcon As Single)
-            Me._PC = Codcon
+        Set(ByVal value As Single)
+            Me._PC = value
         End Set
     End Property
 
@@ -188,8 +188,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._IgicVenta
         End Get
-        Set(ByVal Codcon As Single)
-            Me._IgicVenta = Codcon
+        Set(ByVal value As Single)
+            Me._IgicVenta = value
         End Set
     End Property
 
@@ -198,8 +198,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._IgicCompra
         End Get
-        Set(ByVal Codcon As Single)
-            Me._IgicCompra = Codcon
+        Set(ByVal value As Single)
+            Me._IgicCompra = value
         End Set
     End Property
 
@@ -208,8 +208,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._Detalles
         End Get
-        Set(ByVal Codcon As String)
-            Me._Detalles = Codcon
+        Set(ByVal value As String)
+            Me._Detalles = value
         End Set
     End Property
 
@@ -218,8 +218,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._Ubicacion
         End Get
-        Set(ByVal Codcon As String)
-            Me._Ubicacion = Codcon
+        Set(ByVal value As String)
+            Me._Ubicacion = value
         End Set
     End Property
 
@@ -228,8 +228,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._FechaModificacion
         End Get
-        Set(ByVal Codcon As Date)
-            Me._FechaModificacion = Codcon
+        Set(ByVal value As Date)
+            Me._FechaModificacion = value
         End Set
     End Property
 
@@ -238,8 +238,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._Imagen
         End Get
-        Set(ByVal Codcon As String)
-            Me._Imagen = Codcon
+        Set(ByVal value As String)
+            Me._Imagen = value
         End Set
     End Property
 
@@ -248,8 +248,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._Web
         End Get
-        Set(ByVal Codcon As String)
-            Me._Web = Codcon
+        Set(ByVal value As String)
+            Me._Web = value
         End Set
     End Property
 
@@ -258,8 +258,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._Obsoleto
         End Get
-        Set(ByVal Codcon As Boolean)
-            Me._Obsoleto = Codcon
+        Set(ByVal value As Boolean)
+            Me._Obsoleto = value
         End Set
     End Property
 
@@ -268,8 +268,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._Similares
         End Get
-        Set(ByVal Codcon As String)
-            Me._Similares = Codcon
+        Set(ByVal value As String)
+            Me._Similares = value
         End Set
     End Property
 
@@ -278,8 +278,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._UltimoProveedor
         End Get
-        Set(ByVal Codcon As String)
-            Me._UltimoProveedor = Codcon
+        Set(ByVal value As String)
+            Me._UltimoProveedor = value
         End Set
     End Property
 
@@ -328,8 +328,8 @@ Public Class ClassEntidadArticulo
         Get
             Return Me._FechaUltimaCompra
         End Get
-        Set(ByVal Codcon As Date)
-            Me._FechaUltimaCompra = Codcon
+        Set(ByVal value As Date)
+            Me._FechaUltimaCompra = value
         End Set
     End Property
 

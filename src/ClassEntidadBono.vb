@@ -27,8 +27,8 @@ Public Class ClassEntidadBono
         Get
             Return Me._Id
         End Get
-        Set(ByVal Codcon As Integer)
-            Me._Id = Codcon
+        Set(ByVal value As Integer)
+            Me._Id = value
         End Set
     End Property
 
@@ -37,8 +37,8 @@ Public Class ClassEntidadBono
         Get
             Return Me._NumBono
         End Get
-        Set(ByVal Codcon As String)
-            Me._NumBono = Codcon
+        Set(ByVal value As String)
+            Me._NumBono = value
         End Set
     End Property
 
@@ -47,8 +47,8 @@ Public Class ClassEntidadBono
         Get
             Return Me._IdCliente
         End Get
-        Set(ByVal Codcon As Int32)
-            Me._IdCliente = Codcon
+        Set(ByVal value As Int32)
+            Me._IdCliente = value
         End Set
     End Property
 
@@ -57,8 +57,8 @@ Public Class ClassEntidadBono
         Get
             Return Me._Concepto
         End Get
-        Set(ByVal Codcon As String)
-            Me._Concepto = Codcon
+        Set(ByVal value As String)
+            Me._Concepto = value
         End Set
     End Property
 
@@ -70,8 +70,8 @@ Public Class ClassEntidadBono
         Get
             Return Me._Importe
         End Get
-        Set(ByVal Codcon As Single)
-            Me._Importe = Codcon
+        Set(ByVal value As Single)
+            Me._Importe = value
         End Set
     End Property
 
@@ -80,8 +80,8 @@ Public Class ClassEntidadBono
         Get
             Return Me._Fecha
         End Get
-        Set(ByVal Codcon As Date)
-            Me._Fecha = Codcon
+        Set(ByVal value As Date)
+            Me._Fecha = value
         End Set
     End Property
 
@@ -100,8 +100,8 @@ Public Class ClassEntidadBono
         Get
             Return Me._Detalle
         End Get
-        Set(ByVal Codcon As DataTable)
-            Me._Detalle = Codcon
+        Set(ByVal value As DataTable)
+            Me._Detalle = value
         End Set
     End Property
 
