@@ -249,7 +249,7 @@ Public Class FormDAnticipo
 
         Me.Cursor = Cursors.WaitCursor
 
-        Dim horror As Boolean = False
+        Dim hayError As Boolean = False
 
         ' The previous titular is kept so it can be restored if loading the new one fails.
         Dim oldIdTitular As Integer = cFactura.entidad.IdCliente
@@ -278,9 +278,9 @@ Public Class FormDAnticipo
                 cFactura.entidadTitular = New ClassEntidadCliente
                 cFactura.entidadTitular = clase.entidad
             Else
-                horror = True
+                hayError = True
             End If
-            If horror = False Then
+            If hayError = False Then
                 cFactura.entidad.IdCliente = cFactura.entidadTitular.Id
                 cFactura.entidad.Cliente = cFactura.entidadTitular.NombreRazon
                 ' Mostramos en el LabelCliente el nuevo titular
@@ -291,12 +291,12 @@ Public Class FormDAnticipo
                 ' =========================================================================================================
                 If cFactura.entidad.Id > 0 Then
                     If cFactura.ActualizarTitular() = False Then
-                        horror = True
+                        hayError = True
                     End If
                 End If
                 ' =========================================================================================================
             End If
-            If horror Then
+            If hayError Then
                 cFactura.entidad.IdCliente = oldIdTitular
                 cFactura.entidad.Cliente = oldNombreTitular
                 ' Cargamos el oldTitular

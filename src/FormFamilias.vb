@@ -185,10 +185,9 @@ Public Class FormFamilias
     ' ************************************************************************************************
     Private Function SalvarDatos(ByVal preguntar As Boolean) As Boolean
 
-        ' Despite its name, hayError is returned as True when there is nothing to save, when the
-        ' user declines, or when the save succeeds; it becomes False only when
-        ' GrabaConjuntoRegistros fails.
-        Dim hayError As Boolean = True
+        ' resultado is returned as True when there is nothing to save, when the user declines, or
+        ' when the save succeeds; it becomes False only when GrabaConjuntoRegistros fails.
+        Dim resultado As Boolean = True
 
         ' ¿Hay algún registro modificado? (Añadido, borrado o modificado)
         ' Cuando en el DS aceptemos los cambios con AcceptChanges(), el objeto "dtCambios" quedará Nothing
@@ -231,7 +230,7 @@ Public Class FormFamilias
                     End If
 
                 Else
-                    hayError = False
+                    resultado = False
                     ' No se da mensaje de error porque el método de actualización (ClassBD) ya los da.
                 End If
 
@@ -247,7 +246,7 @@ Public Class FormFamilias
 
         End If
 
-        Return hayError
+        Return resultado
 
     End Function
 
