@@ -72,14 +72,14 @@ Public Class ClassImportar
             ' per weekday name.
             My.Computer.FileSystem.CopyFile(carpetaDatos & nombreBBDD, carpetaBase & nombreCopia, True)
             'compactamos base de datos
-            Dim comprobante As String = ""
+            Dim argumentos As String = ""
             Dim archivo As String = carpetaLanletec & "Utilidades\Compactador2012.exe"
-            comprobante = "/ruta=" & carpetaDatos
-            comprobante &= " /basedatos=" & nombreBBDD
-            comprobante &= " /clave=DEFECTO"
+            argumentos = "/ruta=" & carpetaDatos
+            argumentos &= " /basedatos=" & nombreBBDD
+            argumentos &= " /clave=DEFECTO"
 
             ' The compactor is not awaited, so True is returned while it may still be running.
-            Process.Start(archivo, comprobante)
+            Process.Start(archivo, argumentos)
 
             Return True
         End If

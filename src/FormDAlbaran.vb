@@ -1773,13 +1773,13 @@ Public Class FormDAlbaran
     ''' line does not reopen the list.
     ''' </summary>
     Private Sub TextBoxConcepto_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles TextBoxConcepto.KeyUp
-        Dim lita As String = CType(sender, TextBox).Text.Trim
-        If e.KeyCode = Keys.Enter AndAlso (lita.Length > 0 And cLinea.IdArticulo = 0) Then
+        Dim cadenaBusqueda As String = CType(sender, TextBox).Text.Trim
+        If e.KeyCode = Keys.Enter AndAlso (cadenaBusqueda.Length > 0 And cLinea.IdArticulo = 0) Then
             Me.Cursor = Cursors.WaitCursor
 
             Dim formListado As New FormAlmacen
             formListado.quienLlama = "VENTAS"
-            formListado.cadenaBusqueda = lita
+            formListado.cadenaBusqueda = cadenaBusqueda
             formListado.modoCaptura = True
             formListado.ShowDialog()
 

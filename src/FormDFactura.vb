@@ -1552,9 +1552,9 @@ Public Class FormDFactura
     End Sub
 
     Private Sub TextBoxConcepto_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles TextBoxConcepto.KeyUp
-        Dim lita As String = CType(sender, TextBox).Text.Trim
-        If e.KeyCode = Keys.Enter AndAlso (lita.Length > 0 And cLinea.IdArticulo = 0) Then
-            BuscarEnAlmacen(lita, False)
+        Dim cadenaBusqueda As String = CType(sender, TextBox).Text.Trim
+        If e.KeyCode = Keys.Enter AndAlso (cadenaBusqueda.Length > 0 And cLinea.IdArticulo = 0) Then
+            BuscarEnAlmacen(cadenaBusqueda, False)
         End If
     End Sub
 

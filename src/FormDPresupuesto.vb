@@ -1354,9 +1354,9 @@ Public Class FormDPresupuesto
     End Sub
 
     Private Sub TextBoxConcepto_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles TextBoxConcepto.KeyUp
-        Dim lita As String = CType(sender, TextBox).Text.Trim
-        If e.KeyCode = Keys.Enter AndAlso (lita.Length > 0 And cLinea.IdArticulo = 0) Then
-            BuscarEnAlmacen(lita)
+        Dim cadenaBusqueda As String = CType(sender, TextBox).Text.Trim
+        If e.KeyCode = Keys.Enter AndAlso (cadenaBusqueda.Length > 0 And cLinea.IdArticulo = 0) Then
+            BuscarEnAlmacen(cadenaBusqueda)
         End If
     End Sub
 

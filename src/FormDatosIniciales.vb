@@ -78,11 +78,11 @@ Public Class FormDatosIniciales
                 ' name is the short date and the long time run together, with "/" and ":" removed.
                 ' Other separators the culture uses stay in the name.
                 If My.Computer.FileSystem.FileExists(carpetaDatos & nombreBBDD) Then
-                    Dim ele As String = (Now.ToShortDateString & Now.ToLongTimeString).Replace("/", "")
-                    ele = ele.Replace(":", "")
+                    Dim copiaSeguridadBD As String = (Now.ToShortDateString & Now.ToLongTimeString).Replace("/", "")
+                    copiaSeguridadBD = copiaSeguridadBD.Replace(":", "")
                     ' This CopyFile does not overwrite, so a backup with the same name raises an
                     ' error and ends the program through the Catch.
-                    My.Computer.FileSystem.CopyFile(carpetaDatos & nombreBBDD, carpetaBase & ele & ".bak")
+                    My.Computer.FileSystem.CopyFile(carpetaDatos & nombreBBDD, carpetaBase & copiaSeguridadBD & ".bak")
                 End If
                 ' Overwrite is true, so the blank database always replaces the active one.
                 My.Computer.FileSystem.CopyFile(carpetaBase & bdVacia, carpetaDatos & nombreBBDD, True)
@@ -205,9 +205,9 @@ Public Class FormDatosIniciales
         'Copia la BBDD Demo
         Try
             If My.Computer.FileSystem.FileExists(carpetaDatos & nombreBBDD) Then
-                Dim ele As String = (Now.ToShortDateString & Now.ToLongTimeString).Replace("/", "")
-                ele = ele.Replace(":", "")
-                My.Computer.FileSystem.CopyFile(carpetaDatos & nombreBBDD, carpetaBase & ele & ".bak")
+                Dim copiaSeguridadBD As String = (Now.ToShortDateString & Now.ToLongTimeString).Replace("/", "")
+                copiaSeguridadBD = copiaSeguridadBD.Replace(":", "")
+                My.Computer.FileSystem.CopyFile(carpetaDatos & nombreBBDD, carpetaBase & copiaSeguridadBD & ".bak")
             End If
             My.Computer.FileSystem.CopyFile(carpetaBase & bdDemo, carpetaDatos & nombreBBDD, True)
         Catch ex As Exception

@@ -233,13 +233,13 @@ Public Class FormImportarAlmacen
         Me.Cursor = Cursors.WaitCursor
         Dim huboMinimo As Boolean = False
         For Each r As DataGridViewRow In DgvGmp.Rows
-            Dim Crea As String = r.Cells("BRINOLIX").Value
-            Dim val As String = r.Cells("EXCEL").Value
+            Dim campoBrinoLix As String = r.Cells("BRINOLIX").Value
+            Dim campoAsociadoExcel As String = r.Cells("EXCEL").Value
             ' Only Codigo and Descripcion are required. Either one left unmapped stops the import
             ' before the table is emptied.
-            If Crea = "Codigo" Or Crea = "Descripcion" Then 'Vendrían a ser los campos obligatorios
-                If String.IsNullOrEmpty(val) Then
-                    Mensajin($"NO HA ASOCIADO EL CAMPO OBLIGATORIO {Crea}", "R")
+            If campoBrinoLix = "Codigo" Or campoBrinoLix = "Descripcion" Then 'Vendrían a ser los campos obligatorios
+                If String.IsNullOrEmpty(campoAsociadoExcel) Then
+                    Mensajin($"NO HA ASOCIADO EL CAMPO OBLIGATORIO {campoBrinoLix}", "R")
                     Me.Cursor = Cursors.Default
                     Exit Sub
                 Else

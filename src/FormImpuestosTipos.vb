@@ -66,7 +66,7 @@ Public Class FormImpuestosTipos
     Private Sub SalvarDatos()
         'Añadir nuevo tipo
         Cursor = Cursors.WaitCursor
-        Dim Tipico As Single = 0.0
+        Dim valorTipo As Single = 0.0
         Dim Nuevo As String = TextBoxTipo.Text
         'Chequear datos
         If Nuevo.Length = 0 Then
@@ -77,13 +77,13 @@ Public Class FormImpuestosTipos
         ' Dots become commas so that "21.5" and "21,5" parse alike under a culture whose decimal
         ' separator is the comma, since TryParse reads the current culture.
         Nuevo = Nuevo.Replace(".", ",")
-        If Not (Single.TryParse(Nuevo, Tipico)) Then
+        If Not (Single.TryParse(Nuevo, valorTipo)) Then
             Mensajin("VALOR NO VÁLIDO")
             Cursor = Cursors.Default
             Exit Sub
         End If
         ' Zero and negative rates are rejected, so only positive values reach the database.
-        If Tipico <= 0.0 Then
+        If valorTipo <= 0.0 Then
             Mensajin("VALOR NO VÁLIDO")
             Cursor = Cursors.Default
             Exit Sub
@@ -95,12 +95,12 @@ Public Class FormImpuestosTipos
         ' A new dictionary is needed for each command because cDatos is shared, and parameters
         ' from the previous query would otherwise be sent again.
         cDatos.listaParametros = New Dictionary(Of String, Object)
-        cDatos.listaParametros.Add("@pValor", Tipico)
+        cDatos.listaParametros.Add("@pValor", valorTipo)
         cDatos.respEscalar = cDatos.EjecutarEscalar("")
         If cDatos.respEscalar IsNot Nothing Then
             If IsNumeric(cDatos.respEscalar) Then
                 ' A returned value that differs from the typed one does not count as a duplicate.
-                If CSng(cDatos.respEscalar) = Tipico Then
+                If CSng(cDatos.respEscalar) = valorTipo Then
                     Mensajin("EL VALOR HA INTRODUCIR YA EXISTE")
                     TextBoxTipo.Text = ""
                     TextBoxTipo.Focus()
@@ -121,7 +121,7 @@ Public Class FormImpuestosTipos
         Else
             cDatos.comandoSql = "INSERT INTO IMPUESTOS (Valor) VALUES (@pValor)"
             cDatos.listaParametros = New Dictionary(Of String, Object)
-            cDatos.listaParametros.Add("@pValor", Tipico)
+            cDatos.listaParametros.Add("@pValor", valorTipo)
             'Ejecutar comando SQL
             cDatos.respComando = cDatos.EjecutarComando(False, "")
             ' The insert counts as done only when at least one row was affected.

@@ -775,17 +775,17 @@ Partial Public Class FormMain
                         ' database exists before the compactor runs on it.
                         My.Computer.FileSystem.CopyFile(carpetaDatos & nombreBBDD, carpetaBase & ficheroDestino, True)
 
-                        Dim ficheroUtilidadLornero As String = String.Empty
-                        Dim ficheroUtilidadLorneroCompleto As String = String.Concat(carpetaLanletec, "Utilidades\Compactador2012.exe")
+                        Dim argumentosCompactador As String = String.Empty
+                        Dim rutaCompactador As String = String.Concat(carpetaLanletec, "Utilidades\Compactador2012.exe")
 
                         ' The arguments look like "/ruta=" + carpetaDatos + " /basedatos=" +
                         ' nombreBBDD + " /clave=DEFECTO", all in one string.
-                        ficheroUtilidadLornero = String.Concat("/ruta=", carpetaDatos)
-                        ficheroUtilidadLornero = String.Concat(ficheroUtilidadLornero, " /basedatos=", nombreBBDD)
-                        ficheroUtilidadLornero &= " /clave=DEFECTO"
+                        argumentosCompactador = String.Concat("/ruta=", carpetaDatos)
+                        argumentosCompactador = String.Concat(argumentosCompactador, " /basedatos=", nombreBBDD)
+                        argumentosCompactador &= " /clave=DEFECTO"
 
                         'hacemos una llamada a la utilidad Lornero:
-                        Process.Start(ficheroUtilidadLorneroCompleto, ficheroUtilidadLornero)
+                        Process.Start(rutaCompactador, argumentosCompactador)
                     End If
                 End If
             Catch ex As Exception
