@@ -396,8 +396,6 @@ Public Class ClassImpresion
                                     '6
                                     yEntero += AnchoMaxDatosEmpresa
                                     Dim lineasArea As Integer = 0
-                                    Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
-                                    lineaBrush.Dispose()
                                     tamLinea = L.MeasureString(lineas, Fuente10)
                                     anchoLinea = CInt(tamLinea.Width)
                                     If anchoLinea > limiteAnchoLinea Then
@@ -468,8 +466,6 @@ Public Class ClassImpresion
                         '6
                         yEntero += AnchoMaxDatosEmpresa
                         Dim lineasArea As Integer = 0
-                        Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
-                        lineaBrush.Dispose()
                         tamLinea = L.MeasureString(lineas, Fuente10)
                         anchoLinea = CInt(tamLinea.Width)
                         If anchoLinea > limiteAnchoLinea Then
@@ -554,8 +550,6 @@ Public Class ClassImpresion
                     '6
                     yEntero += AnchoMaxDatosEmpresa
                     Dim lineasArea As Integer = 0
-                    Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
-                    lineaBrush.Dispose()
                     tamLinea = L.MeasureString(lineas, Fuente10)
                     anchoLinea = CInt(tamLinea.Width)
                     If anchoLinea > limiteAnchoLinea Then
@@ -932,8 +926,6 @@ Public Class ClassImpresion
                                     '6
                                     yEntero += AnchoMaxDatosEmpresa
                                     Dim lineasArea As Integer = 0
-                                    Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
-                                    lineaBrush.Dispose()
                                     tamLinea = L.MeasureString(lineas, Fuente10)
                                     anchoLinea = CInt(tamLinea.Width)
                                     If anchoLinea > limiteAnchoLinea Then
@@ -1015,8 +1007,6 @@ Public Class ClassImpresion
                             '6
                             yEntero += AnchoMaxDatosEmpresa
                             Dim lineasArea As Integer = 0
-                            Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
-                            lineaBrush.Dispose()
                             tamLinea = L.MeasureString(lineas, Fuente10)
                             anchoLinea = CInt(tamLinea.Width)
                             If anchoLinea > limiteAnchoLinea Then
@@ -1063,8 +1053,6 @@ Public Class ClassImpresion
                         '6
                         yEntero += AnchoMaxDatosEmpresa
                         Dim lineasArea As Integer = 0
-                        Dim lineaBrush As Brush = New SolidBrush(Color.FromArgb(230, 236, 238, 240))
-                        lineaBrush.Dispose()
                         tamLinea = L.MeasureString(lineas, Fuente10)
                         anchoLinea = CInt(tamLinea.Width)
                         If anchoLinea > limiteAnchoLinea Then
