@@ -225,7 +225,7 @@ Public Class ClassAlbaran
         ' Tipo 0 is a normal article, 1 a service and 2 a kit. Any other value leaves isOK False,
         ' and the call fails.
         Select Case idTipo
-            Case 0
+            Case TipoDeArticulo.Normal
                 'normal
                 If controlStock = True Then
                     Dim newStock As Single
@@ -251,10 +251,10 @@ Public Class ClassAlbaran
                     'no controlado, no actualizar stock
                     isOK = True
                 End If
-            Case 1
+            Case TipoDeArticulo.Servicio
                 'servicio no se controla el stock.
                 isOK = True
-            Case 2
+            Case TipoDeArticulo.Compuesto
                 'kit.
                 'averiguar los artículos que tienen componente este kid.
                 comandoSql = "SELECT * FROM COMPUESTOS WHERE IdCompuesto=@pIdCompuesto"

@@ -220,7 +220,7 @@ Public Class ClassCompra
                             .IgicCompra = impuesto
                             .ControlStock = True
                             .StockMinimo = 0
-                            .Tipo = 0
+                            .Tipo = TipoDeArticulo.Normal
                             .UltimoProveedor = entidad.Proveedor
                             .FechaUltimaCompra = entidad.Fecha
                             .NumDocUltimaCompra = entidad.NumDocumento
@@ -621,7 +621,7 @@ Public Class ClassCompra
                             .IgicCompra = cLinea.Impuesto
                             .ControlStock = True
                             .StockMinimo = 0
-                            .Tipo = 0
+                            .Tipo = TipoDeArticulo.Normal
                             .UltimoProveedor = entidad.Proveedor
                             .FechaUltimaCompra = entidad.Fecha
                             .NumDocUltimaCompra = entidad.NumDocumento

@@ -136,10 +136,10 @@ Public Class ClassFactura
         If resp.Key OrElse resp.Value Is Nothing Then Return False
         If CBool(resp.Value("Obsoleto")) Then Return True
         Select Case CInt(resp.Value("Tipo"))
-            Case 0
+            Case TipoDeArticulo.Normal
                 If Not CBool(resp.Value("ControlStock")) Then Return True
                 Return ComandoConTransaccion("UPDATE ALMACEN SET Stock=Stock-@p0 WHERE Id=@p1", cantidad, idArticulo) > 0
-            Case 2
+            Case TipoDeArticulo.Compuesto
                 comandoSql = "SELECT IdArticulo,Cantidad FROM COMPUESTOS WHERE IdCompuesto=@pIdCompuesto"
                 listaParametros = New Dictionary(Of String, Object) From {{"@pIdCompuesto", idArticulo}}
                 Dim componentes As DataTable = EjecutarConsultaConConexion(True)

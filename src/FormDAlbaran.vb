@@ -611,7 +611,7 @@ Public Class FormDAlbaran
             ' Tipo 0 is checked against its own stock and Tipo 2 (composite) against each element.
             ' Other types get no stock check. Tipo is only read from the store in
             ' DgvLineas_CellDoubleClick; the pickers and the code lookup do not set it.
-            If cLinea.Tipo = 0 Then
+            If cLinea.Tipo = TipoDeArticulo.Normal Then
                 If cLinea.ControlStock And cLinea.Cantidad > 0 Then
                     Dim sumaCantidadLineasMismoArticulo As Single = 0
                     ' Includes every grid row of this article, the row under edit among them.
@@ -674,7 +674,7 @@ Public Class FormDAlbaran
                     End If
                 End If
 
-            ElseIf cLinea.Tipo = 2 Then
+            ElseIf cLinea.Tipo = TipoDeArticulo.Compuesto Then
                 'Un artículo es compuesto cuando está formado por otro u otros artículos
                 'Comprobar stock elementos del compuesto
 

@@ -500,7 +500,7 @@ Public Class FormDFactura
 
             Dim stk As Single
             Dim stkNecesario As Single
-            If cLinea.Tipo = 0 Then
+            If cLinea.Tipo = TipoDeArticulo.Normal Then
                 If cLinea.ControlStock And cLinea.Cantidad > 0 Then
                     Dim sumaCantidadLineasMismoArticulo As Single = 0
                     For Each fila As DataGridViewRow In DgvLineas.Rows
@@ -544,7 +544,7 @@ Public Class FormDFactura
                     End If
                 End If
 
-            ElseIf cLinea.Tipo = 2 Then
+            ElseIf cLinea.Tipo = TipoDeArticulo.Compuesto Then
 
                 Dim sumaCantidadLineasMismoArticulo As Single = 0
                 For Each fila As DataGridViewRow In DgvLineas.Rows
