@@ -167,8 +167,7 @@ Public Class ClassBD
 
     ''' <summary>Key True = la lectura falló; Value = la primera fila o Nothing.</summary>
     Public Function ObtenerRegistro() As KeyValuePair(Of Boolean, DataRow)
-        Dim dt As DataTable = EjecutarConsulta()
-        Return PrimeraFila(dt)
+        Return PrimeraFila(EjecutarConsulta())
     End Function
 
     Public Function ObtenerRegistroConConexion(ByVal conConexion As Boolean) As KeyValuePair(Of Boolean, DataRow)

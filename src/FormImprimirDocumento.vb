@@ -17,8 +17,7 @@ Public Class FormImprimirDocumento
         ElseIf ComboBoxImpresoras.Items.Contains(puestoImpresoraTickets) Then
             ComboBoxImpresoras.SelectedItem = puestoImpresoraTickets
         Else
-            Dim pSs As New PrinterSettings
-            ComboBoxImpresoras.SelectedItem = pSs.PrinterName
+            ComboBoxImpresoras.SelectedItem = New PrinterSettings().PrinterName
         End If
         ComboBoxCopias.SelectedItem = cImpresion.queImprimir
     End Sub
