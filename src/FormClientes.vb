@@ -449,7 +449,7 @@ Public Class FormClientes
 
         If Not Dgv.CurrentRow Is Nothing Then
             ' The customer's alert text is shown before the selection is accepted.
-            If Not String.IsNullOrEmpty(Dgv.CurrentRow.Cells("Alerta").Value) Then
+            If Not String.IsNullOrEmpty(Dgv.CurrentRow.Cells("Alerta").Value.ToString) Then
                 MessageBox.Show(CStr(Dgv.CurrentRow.Cells("NombreRazon").Value) & vbCrLf & CStr(Dgv.CurrentRow.Cells("Alerta").Value),
                                 "ALERTA", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If

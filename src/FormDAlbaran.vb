@@ -134,6 +134,8 @@ Public Class FormDAlbaran
                         cerrarFormulario = True
                         Return
                     End If
+                Else
+                    clienteTitular.entidad = cAlbaran.entidadTitular
                 End If
 
                 cAlbaran.entidadTitular = New ClassEntidadCliente

@@ -1462,7 +1462,7 @@ Public Class FormDCompra
             ' positive. Otherwise Retencion is stored as 0 and Total stays the sum of subtotals.
             If gUsarIRPF And gPorIRPF > 0 Then
                 'Reducir el impuesto del total
-                ImporteRetencion = Math.Round(linBase * gPorIRPF / 100, gNumDecimales)
+                ImporteRetencion = Math.Round(localListaBasesImponibles.Sum(Function(b) b.Base) * gPorIRPF / 100, gNumDecimales)
                 cCompra.entidad.Total -= ImporteRetencion
                 LabelImporteIRPF.Text = FormatNumber(ImporteRetencion * -1, gNumDecimales, , , )
             End If

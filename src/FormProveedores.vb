@@ -354,7 +354,7 @@ Public Class FormProveedores
     Private Sub Capturar()
         If Not Dgv.CurrentRow Is Nothing Then
             ' The alert only warns; after OK the supplier is still returned.
-            If Not String.IsNullOrEmpty(Dgv.CurrentRow.Cells("Alerta").Value) Then
+            If Not String.IsNullOrEmpty(Dgv.CurrentRow.Cells("Alerta").Value.ToString) Then
                 MessageBox.Show(Dgv.CurrentRow.Cells("NombreRazon").Value & vbNewLine & CType(Dgv.CurrentRow.Cells("Alerta").Value, String),
                                 "ALERTA", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If

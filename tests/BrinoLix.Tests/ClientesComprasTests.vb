@@ -183,4 +183,27 @@ Public Class ClientesComprasTests
         Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM D_COMPRAS")))
     End Sub
 
+    <Fact>
+    Public Sub RetencionDeUnaCompraSeTomaDeTodasSusLineas()
+        NuevaBase()
+        For Each articulo In {New Object() {"R2", 2}, New Object() {"R4", 4}}
+            Sql("INSERT INTO ALMACEN (Codigo, IdAlmacen, Descripcion, Stock, IdFamilia, IdSubFamilia, PC, ControlStock, Tipo) VALUES (@p0, 1, @p0, 0, 1, 1, @p1, True, 0)", articulo(0), articulo(1))
+        Next
+        dicUsuariosAcceso = New Dictionary(Of Integer, String) From {{1, "ADMIN"}}
+        lisImpuestos = New List(Of Single)
+        DemoFinalizada = False      ' within the trial, as Proteccion leaves it
+        gUsarIRPF = True : gPorIRPF = 15
+        Dim f As New FormDCompra
+        f.Show()
+        For Each codigo In {"R2", "R4"}
+            GetType(FormDCompra).GetMethod("ObtenerArticuloPorCodigo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {codigo})
+            f.ButtonLineaAceptar.PerformClick()
+        Next
+        gUsarIRPF = False : gPorIRPF = 0
+        ' 15 % of both lines, 2 + 4.
+        Assert.Equal(0.9F, f.cCompra.entidad.Retencion)
+        Assert.Equal(5.1F, f.cCompra.entidad.Total)
+        f.Close()
+    End Sub
+
 End Class

@@ -309,6 +309,20 @@ Public Class DocumentosAlmacenTests
     End Sub
 
     <Fact>
+    Public Sub AlbaranNuevoDelLlamadorMiniConservaElTitularQueTrae()
+        NuevaBase()
+        dicUsuariosAcceso = New Dictionary(Of Integer, String) From {{1, "ADMIN"}}
+        lisImpuestos = New List(Of Single)
+        Dim f As New FormDAlbaran With {.quienLlama = "GESFACPROMINI"}
+        f.cAlbaran.entidad.IdCliente = 7
+        f.cAlbaran.entidadTitular = New ClassEntidadCliente With {.Id = 7, .NombreRazon = "ANA GARCIA LOPEZ"}
+        f.Show()
+        Assert.Equal(7, f.cAlbaran.entidad.IdCliente)
+        Assert.Equal("ANA GARCIA LOPEZ", f.LabelCliente.Text)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub ConsultaDePresupuestosBorraUnoYLaDeFacturasSumaLoPendiente()
         NuevaBase()
         Dim hoy As String = Today.ToString("yyyy-MM-dd") & " 00:00:00"
