@@ -401,8 +401,7 @@ Public Class ClassCompra
     End Function
 
     ''' <summary>
-    ''' Totals are taken from entidad, so it must already reflect the removed line.
-    ''' D_IMPUESTOS_COMPRAS is not touched here.
+    ''' Totals and tax rows are taken from entidad, so it must already reflect the removed line.
     ''' </summary>
     Public Function EliminarLinea(linea As ClassEntidadLinea) As Boolean
         Dim exito As Boolean = False
@@ -449,6 +448,15 @@ Public Class ClassCompra
 
             If respComando > 0 Then
                 operacion = True
+                ' D_IMPUESTOS_COMPRAS is written again from the remaining bases, as InsertarLinea does.
+                ComandoSql = "DELETE * FROM D_IMPUESTOS_COMPRAS WHERE IdDocumento=@pIdDocumento"
+                listaParametros = New Dictionary(Of String, Object) From {{"@pIdDocumento", entidad.Id}}
+                EjecutarComandoConTrasaccion(False, False, True, False, False, "")
+                For Each impuesto As ClassBaseImponible In entidad.ListaBasesImponibles
+                    ComandoSql = "INSERT INTO D_IMPUESTOS_COMPRAS (IdDocumento, Base, Porcentaje, Importe) VALUES (@pIdDocumento, @pBase, @pPorcentaje, @pImporte)"
+                    listaParametros = New Dictionary(Of String, Object) From {{"@pIdDocumento", entidad.Id}, {"@pBase", impuesto.Base}, {"@pPorcentaje", impuesto.Tipo}, {"@pImporte", impuesto.Impuesto}}
+                    If EjecutarComandoConTrasaccion(False, False, True, False, False, "") <= 0 Then operacion = False
+                Next
             End If
         End If
 
@@ -630,6 +638,7 @@ Public Class ClassCompra
                         End With
 
                         idArticulo = InsertarNuevoArticulo(nuevoArticulo)
+                        cLinea.IdArticulo = idArticulo
 
                         If idArticulo > 0 Then
                             exito = 1
@@ -773,6 +782,18 @@ Public Class ClassCompra
 
                 ComandoSql &= " Codigo=@pCodigo"
                 listaParametros.Add("@pCodigo", cLinea.Codigo)
+            End If
+
+            If DetectarCambioEnLinea("Referencia", cLinea, cLineaOld) Then
+                If String.IsNullOrEmpty(ComandoSql) Then
+                    ComandoSql = "UPDATE D_COMPRAS_LINEAS SET"
+                Else
+                    ComandoSql &= " ,"
+                End If
+
+                ComandoSql &= " IdReferencia=@pIdReferencia, Referencia=@pReferencia"
+                listaParametros.Add("@pIdReferencia", cLinea.IdReferencia)
+                listaParametros.Add("@pReferencia", cLinea.Referencia)
             End If
 
             If DetectarCambioEnLinea("Concepto", cLinea, cLineaOld) Then
@@ -1046,6 +1067,8 @@ Public Class ClassCompra
                 If cLinea.Impuesto <> cLineaOld.Impuesto Then Return True
             Case "Detalles"
                 If cLinea.Detalles <> cLineaOld.Detalles Then Return True
+            Case "Referencia"
+                If cLinea.Referencia <> cLineaOld.Referencia OrElse cLinea.IdReferencia <> cLineaOld.IdReferencia Then Return True
         End Select
 
         Return False

@@ -188,6 +188,7 @@ Public Class FormDAlbaran
             'TRAER DATOS BÁSICOS Y LINEAS DE DETALLE DEL DOCUMENTO
             If cAlbaran.ObtenerDocumento() Then
                 Me.LabelDocumento.Text = cAlbaran.entidad.NumDocumento
+                clienteTipoPVP = cAlbaran.entidadTitular.TipoPVP
                 Me.LabelFecha.Text = cAlbaran.entidad.Fecha.ToShortDateString
                 Me.LabelIdCliente.Text = cAlbaran.entidad.IdCliente.ToString
                 Me.LabelCliente.Text = cAlbaran.entidad.Cliente

@@ -217,8 +217,8 @@ Public Class FormDCompra
 
     ''' <summary>
     ''' Opens the supplier picker and copies the chosen record into the document. The previous
-    ''' values are captured first so a failed lookup leaves the document as it was. Only the entity
-    ''' in memory and the labels change here.
+    ''' values are captured first so a failed lookup leaves the document as it was. A saved purchase
+    ''' also writes the new supplier, as the other documents do.
     ''' </summary>
     Private Sub SeleccionarTitular()
 
@@ -258,6 +258,7 @@ Public Class FormDCompra
                     cCompra.entidad.Proveedor = cCompra.entidadTitular.NombreRazon
                     LabelIdCliente.Text = cCompra.entidad.IdProveedor
                     LabelCliente.Text = cCompra.entidad.Proveedor
+                    If cCompra.entidad.Id > 0 AndAlso Not cCompra.ActualizarTotal(True, False) Then Mensajin("ERROR AL ACTUALIZAR LOS TOTALES DEL DOCUMENTO")
                 End If
             End If
 
@@ -819,6 +820,7 @@ Public Class FormDCompra
                             Else
                                 'idLinea
                                 grid.Item("Id", indiceLinea).Value = tmpIdNuevaLineaCompra
+                                grid.Item("IdArticulo", indiceLinea).Value = cLinea.IdArticulo
                             End If
 
 

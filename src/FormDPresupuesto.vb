@@ -122,6 +122,7 @@ Public Class FormDPresupuesto
             'TRAER DATOS BÁSICOS Y LINEAS DE DETALLE DEL DOCUMENTO
             If cPresupuesto.ObtenerDocumento() Then
                 Me.LabelDocumento.Text = cPresupuesto.entidad.NumDocumento
+                clienteTipoPVP = cPresupuesto.entidadTitular.TipoPVP
                 Me.LabelFecha.Text = cPresupuesto.entidad.Fecha.ToShortDateString
                 Me.LabelIdCliente.Text = cPresupuesto.entidad.IdCliente.ToString
                 Me.LabelCliente.Text = cPresupuesto.entidad.Cliente

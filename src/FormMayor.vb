@@ -108,8 +108,9 @@ Public Class FormMayor
         'rellenamos la linea de saldo anterior
         Try
             ' The earlier-balance row has Id 0, so LevantarDocumento never opens anything for it.
-            ' It passes seven values, so for clients ESANTICIPO stays null.
-            tMayor.Rows.Add(0, DtpDesde.Value.ToShortDateString, String.Format("ANTERIOR A {0}", cAsociada.FechaInicio.ToShortDateString), saldoDebeAnterior, saldoHaberAnterior, String.Empty, String.Empty)
+            ' It passes seven values, so for clients ESANTICIPO stays null. Supplier purchases (HABER)
+            ' go in the DEBE column, as in the rows of the period below.
+            tMayor.Rows.Add(0, DtpDesde.Value.ToShortDateString, String.Format("ANTERIOR A {0}", cAsociada.FechaInicio.ToShortDateString), If(cAsociada.TipoTitular = "CLIENTE", saldoDebeAnterior, saldoHaberAnterior), If(cAsociada.TipoTitular = "CLIENTE", saldoHaberAnterior, saldoDebeAnterior), String.Empty, String.Empty)
             'acumulamos el DEBE Y HABER anteriores 
             saldoHaber += saldoHaberAnterior
             saldoDebe += saldoDebeAnterior

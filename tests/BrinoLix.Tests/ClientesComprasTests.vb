@@ -184,6 +184,37 @@ Public Class ClientesComprasTests
     End Sub
 
     <Fact>
+    Public Sub LineaDeUnArticuloNuevoEnUnaCompraGrabadaGuardaSuReferenciaYSeBorraConSuStockYSuImpuesto()
+        Dim compra As ClassCompra = GrabarCompra()
+        dicUsuariosAcceso = New Dictionary(Of Integer, String) From {{1, "ADMIN"}}
+        lisImpuestos = New List(Of Single) From {7}
+        DemoFinalizada = False      ' within the trial, as Proteccion leaves it
+        Dim f As New FormDCompra
+        f.cCompra.entidad.Id = compra.entidad.Id
+        f.Show()
+        Application.DoEvents()
+        ' 4 of a code the warehouse lacks, at 3 and 7 %.
+        f.TextBoxCodigo.Text = "NUEVO2" : f.TextBoxConcepto.Text = "NUEVO2" : f.TextBoxCantidad.Text = "4" : f.TextBoxPVP.Text = "3"
+        f.ComboBoxImpuesto.SelectedItem = 7.0F
+        f.ButtonLineaAceptar.PerformClick()
+        Assert.Equal(4.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Codigo='NUEVO2'")))
+        ' The line picked again in the grid: the supplier's reference typed, then the line deleted.
+        Dim elegir = Sub() GetType(FormDCompra).GetMethod("DgvLineas_CellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.DgvLineas, New DataGridViewCellEventArgs(f.DgvLineas.Columns("Concepto").Index, 2)})
+        f.DgvLineas.CurrentCell = f.DgvLineas.Rows(2).Cells("Concepto")
+        elegir()
+        f.TextBoxReferencia.Text = "RF-9"
+        f.ButtonLineaAceptar.PerformClick()
+        Assert.Equal("RF-9", Sql("SELECT Referencia FROM D_COMPRAS_LINEAS WHERE Codigo='NUEVO2'"))
+        f.DgvLineas.CurrentCell = f.DgvLineas.Rows(2).Cells("Concepto")
+        elegir()
+        f.ButtonLineaBorrar.PerformClick()
+        Assert.Equal(0.0, CDbl(Sql("SELECT Stock FROM ALMACEN WHERE Codigo='NUEVO2'")))
+        ' The tax rows hold the two lines left, 5 x 2 + 3 x 2.
+        Assert.Equal(16.0, CDbl(Sql("SELECT SUM(Base) FROM D_IMPUESTOS_COMPRAS WHERE IdDocumento=" & compra.entidad.Id)), 2)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub RetencionDeUnaCompraSeTomaDeTodasSusLineas()
         NuevaBase()
         For Each articulo In {New Object() {"R2", 2}, New Object() {"R4", 4}}

@@ -257,7 +257,9 @@ Public Class DocumentosAlmacenTests
     Public Sub ArticuloRepetidoEnUnAlbaranGrabadoSeSumaALaLineaConSuImporte()
         NuevaBase()
         Dim idArticulo As Integer = NuevoArticulo("T6", 1, 10)
-        Ejecutar("UPDATE ALMACEN SET PVP1=2 WHERE Id=" & idArticulo)
+        ' The customer buys at price tier 2.
+        Ejecutar("UPDATE ALMACEN SET PVP1=5, PVP2=2 WHERE Id=" & idArticulo)
+        Ejecutar("UPDATE CLIENTES SET TipoPVP=2 WHERE Id=1")
         Dim albaran As ClassAlbaran = AlbaranGrabado(idArticulo)
         dicUsuariosAcceso = New Dictionary(Of Integer, String) From {{1, "ADMIN"}}
         lisImpuestos = New List(Of Single)

@@ -92,6 +92,16 @@ Public Class ExplotacionAdminTests
         Assert.Equal(30D.ToString("c"), f.LabPendiente.Text)
         Assert.Equal("SALDO ACREEDOR", f.LabelLeyendaSaldo.Text)
         f.Close()
+
+        ' A purchase before the period shows in the earlier balance row under DEBE, as the period's purchases do.
+        Dim otro As Integer = Sql("INSERT INTO PROVEEDORES (NombreRazon) VALUES (@p0)", "PAPELERA")
+        Compra(otro, Today.AddYears(-2), 80)
+        Dim g As New FormMayor
+        g.cAsociada.TipoTitular = "PROVEEDOR"
+        g.cAsociada.TitularId = otro
+        Abrir(g)
+        Assert.Equal(80.0F, CSng(g.Dgv.Rows(0).Cells("DEBE").Value))
+        g.Close()
     End Sub
 
     ' ---------------------------------------------------------------------------------------------

@@ -59,6 +59,24 @@ Public Class PresupuestoImpresionTests
     End Sub
 
     <Fact>
+    Public Sub ArticuloAnadidoAUnPresupuestoGrabadoLlevaLaTarifaDelCliente()
+        NuevaBase()
+        Dim id As Integer = GrabarPresupuesto().entidad.Id
+        Dim idCliente As Integer = Sql("INSERT INTO CLIENTES (NombreRazon, TipoPVP) VALUES (@p0, 2)", "ANA GARCIA LOPEZ")
+        Ejecutar("UPDATE D_PRESUPUESTOS SET IdCliente=" & idCliente)
+        Sql("INSERT INTO ALMACEN (Codigo, IdAlmacen, Descripcion, PVP1, PVP2, IdFamilia, IdSubFamilia, ControlStock, Tipo) VALUES (@p0, 1, @p0, 5, 2, 1, 1, True, 0)", "CLAVO")
+        dicUsuariosAcceso = New Dictionary(Of Integer, String) From {{1, "ADMIN"}}
+        lisImpuestos = New List(Of Single)
+        Dim f As New FormDPresupuesto
+        f.cPresupuesto.entidad.Id = id
+        f.Show()
+        Application.DoEvents()
+        GetType(FormDPresupuesto).GetMethod("ObtenerArticuloPorCodigo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {"CLAVO"})
+        Assert.Equal(2.0F, CSng(f.TextBoxPVP.Tag))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub ModificarUnaLineaActualizaElTotal()
         NuevaBase()
         Dim p As ClassPresupuesto = GrabarPresupuesto()
